@@ -170,7 +170,7 @@ Partial Public Class frmMain
         formToolTip.SetToolTip(btnLoginCheck, "Login to current FTP, set avoid directories and start directory if necessary")
         formToolTip.SetToolTip(tbxGetMovies, "Enter parts of file names for movies you want to get. Enter one string per line. Upper and lowercase characters are treated the same. ")
         formToolTip.SetToolTip(tbxGetPictures, "Enter parts of file names for pictures you want to get. Enter one string per line. Upper and lowercase characters are treated the same. ")
-        formToolTip.SetToolTip(tbxGetPictures, "Enter parts of file names for pictures you want to avoid. Enter one string per line. Upper and lowercase characters are treated the same. ")
+        formToolTip.SetToolTip(tbxAvoidPictures, "Enter parts of file names for pictures you want to avoid. Enter one string per line. Upper and lowercase characters are treated the same. ")
         formToolTip.SetToolTip(rbnBPFTP, "Select FTP server being used to serve files")
         formToolTip.SetToolTip(rbnGene6, "Select FTP server being used to serve files")
         formToolTip.SetToolTip(btnFTPdirectory, "Set to directory where BPFTP server keeps users.ini file or Gene6 FTP server keeps users .ini files. This makes it possible to kick users from FTP.")

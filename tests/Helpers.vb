@@ -37,4 +37,75 @@ Public Module Helpers
         End While
     End Sub
 
+    ''' <summary>
+    ''' Runs SQL on the test server as the test user, without choosing a database.
+    ''' </summary>
+    Public Function Sql(ByVal text As String) As Object
+        Using connection As New MySql.Data.MySqlClient.MySqlConnection("Data Source=127.0.0.1;Port=" & DbPort & ";User Id=hoover;Password=hoover")
+            connection.Open()
+            Using command As New MySql.Data.MySqlClient.MySqlCommand(text, connection)
+                Return command.ExecuteScalar()
+            End Using
+        End Using
+    End Function
+
+    ''' <summary>
+    ''' Creates a collection table as Setup and Maintain does, empty.
+    ''' </summary>
+    Public Sub NewTable(ByVal name As String)
+        Sql("CREATE DATABASE IF NOT EXISTS hoovertest")
+        Sql("DROP TABLE IF EXISTS hoovertest." & name)
+        Sql("CREATE TABLE hoovertest." & name & " (filename varchar(255) NOT NULL, filesize bigint(20) NOT NULL, " & _
+            "filepath varchar(255) NOT NULL, filetime varchar(255) NOT NULL, fileMD5 varchar(255) default NULL, " & _
+            "KEY indexPicture (filename,filesize), KEY indexMD5 (fileMD5))")
+    End Sub
+
+    ''' <summary>
+    ''' Answers every message box that opens while the returned timer runs by clicking the named
+    ''' button, and records their texts.
+    ''' </summary>
+    Public Function AnswerMessageBoxes(ByVal buttonText As String, ByVal seen As List(Of String)) As Timer
+        Dim answer As New Timer
+        answer.Interval = 200
+        AddHandler answer.Tick, Sub()
+                                    For Each form As Form In Application.OpenForms
+                                        If form.GetType().Name.Contains("MessageBox") Then
+                                            For Each control As Control In AllControls(form)
+                                                If TypeOf control Is Label Then seen.Add(control.Text)
+                                            Next
+                                            For Each control As Control In AllControls(form)
+                                                If TypeOf control Is Button AndAlso control.Text.Replace("&", "") = buttonText Then
+                                                    CType(control, Button).PerformClick()
+                                                    Exit Sub
+                                                End If
+                                            Next
+                                        End If
+                                    Next
+                                End Sub
+        answer.Start()
+        Return answer
+    End Function
+
+    Private Function AllControls(ByVal parent As Control) As List(Of Control)
+        Dim result As New List(Of Control)
+        For Each child As Control In parent.Controls
+            result.Add(child)
+            result.AddRange(AllControls(child))
+        Next
+        Return result
+    End Function
+
+    ''' <summary>
+    ''' Saves a trader through the FTP sites tab, pointing at the test FTP server.
+    ''' </summary>
+    Public Sub SaveTrader(ByVal main As FTPHoover.frmMain, ByVal name As String, Optional ByVal password As String = "hoover")
+        main.cboFTPName.Text = name
+        main.tbxFTPAddress.Text = "127.0.0.1"
+        main.tbxUsername.Text = "hoover"
+        main.tbxPassword.Text = password
+        main.tbxPort.Text = FtpPort.ToString
+        main.cbxFTPPassive.Checked = True
+        main.btnFTPSave.PerformClick()
+    End Sub
+
 End Module
