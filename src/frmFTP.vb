@@ -407,14 +407,15 @@ Public Class frmFTP
         myListViewItem.ForeColor = Color.Blue
     End Sub
 
-    Private Sub btnFTPCommandExecute_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnFTPCommandExecute.Click
-        'Execute FTP command
-        If tbxFTPCommandInput.Text = "" Then
+    Private Sub btnFTPCommandExecute_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnFTPCommandExecute.Click, btnFTPCommandExecute2.Click
+        'Execute FTP command, from the FTP tab or the Log tab
+        Dim commandInput As TextBox = If(sender Is btnFTPCommandExecute2, tbxFTPCommandInput2, tbxFTPCommandInput)
+        If commandInput.Text = "" Then
             sbFTP.Text = "Enter a command to FTP server"
             Exit Sub
         End If
 
-        FTPCommandString = tbxFTPCommandInput.Text
+        FTPCommandString = commandInput.Text
         ExecuteFTPCommand()
     End Sub
 

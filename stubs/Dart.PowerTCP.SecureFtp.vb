@@ -133,16 +133,12 @@ Namespace Global.Dart.PowerTCP.SecureFtp
             End Select
             client.Config.ValidateAnyCertificate = True
             client.LegacyLogger = AddressOf OnLog
-            Try
-                client.Connect()
-            Catch ex As Exception
-                Dim inner As Exception = ex
-                Do While inner IsNot Nothing
-                    If TypeOf inner Is System.Net.Sockets.SocketException Then Throw inner
-                    inner = inner.InnerException
-                Loop
-                Throw
-            End Try
+            ' FluentFTP reports a refused or unreachable address as a time-out; a plain socket
+            ' reports it as the SocketException it is.
+            Using probe As New System.Net.Sockets.TcpClient
+                probe.Connect(Server, ServerPort)
+            End Using
+            client.Connect()
             RaiseEvent ConnectedChanged(Me, EventArgs.Empty)
         End Sub
 

@@ -96,6 +96,22 @@ Public Module Helpers
     End Function
 
     ''' <summary>
+    ''' Makes a new folder on the test FTP server and returns its name.
+    ''' </summary>
+    Public Function NewFtpFolder() As String
+        Dim name As String = "site" & Guid.NewGuid().ToString("N").Substring(0, 8)
+        Directory.CreateDirectory(Path.Combine(FtpRoot, name))
+        Return name
+    End Function
+
+    Public Function OpenForm(Of T As Form)() As T
+        For Each form As Form In Application.OpenForms
+            If TypeOf form Is T Then Return CType(form, T)
+        Next
+        Return Nothing
+    End Function
+
+    ''' <summary>
     ''' Saves a trader through the FTP sites tab, pointing at the test FTP server.
     ''' </summary>
     Public Sub SaveTrader(ByVal main As FTPHoover.frmMain, ByVal name As String, Optional ByVal password As String = "hoover")
