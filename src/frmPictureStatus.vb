@@ -19,8 +19,9 @@ Public Class frmPictureStatus
 
         'This call is required by the Windows Form Designer.
         InitializeComponent()
-        ' Analysis, download and login run on their own threads and write straight to controls.
-        ' With this check off, WinForms does not throw on those cross-thread calls.
+        ' Analysis, download and login are queued onto the form's thread with BeginInvoke, as
+        ' Mono's X11 driver hangs when another thread scrolls a list view. The FTP component keeps
+        ' the form responsive through DoEvents meanwhile.
         System.Windows.Forms.Control.CheckForIllegalCrossThreadCalls = False
 
         InitializeExtendedStatusBar()
@@ -347,20 +348,18 @@ Public Class frmPictureStatus
         ByVal e As System.EventArgs _
     ) Handles btnSearchFTPAgain.Click
         ' Clears a cancel left over from an earlier stop, or the new listing would end at its
-        ' first entry. The listing runs on the calling thread; only the analysis moves to a
-        ' worker.
+        ' first entry. The listing runs at once; the analysis is queued.
         CancelDownloadRequested = False
         GetFileListFromFTP()
         AnalyzeOnButtonSearchAgainJob()
     End Sub
 
     Private Sub AnalyzeOnButtonSearchAgainJob()
-        Dim MyNewThreadInstance As New System.Threading.Thread(AddressOf AnalyzeOnButtonSearchAgain)
-        MyNewThreadInstance.Start()
+        BeginInvoke(New MethodInvoker(AddressOf AnalyzeOnButtonSearchAgain))
     End Sub
 
     ''' <summary>
-    ''' Worker thread body. It analyses the fresh listing, shows the queue and writes the queue back
+    ''' Queued job. It analyses the fresh listing, shows the queue and writes the queue back
     ''' to disk, in that order.
     ''' </summary>
     Private Sub AnalyzeOnButtonSearchAgain()
@@ -436,21 +435,18 @@ Public Class frmPictureStatus
             Call StartDownloadJob()
         Else
             Call GetFileListFromFTP()
-            ' A first run lists the site here and then hands analysis and download to one worker
-            ' thread.
+            ' A first run lists the site here and then queues analysis and download as one job.
             Call AnalyzeOnStartDownloadJob()
         End If
     End Sub
 
     Private Sub AnalyzeOnStartDownloadJob()
-        Dim MyNewThreadInstance As New System.Threading.Thread(AddressOf AnalyzeOnStartDownload)
-
-        MyNewThreadInstance.Start()
+        BeginInvoke(New MethodInvoker(AddressOf AnalyzeOnStartDownload))
     End Sub
 
 
     ''' <summary>
-    ''' Worker thread body. The analysis always runs, even when the listing failed. The download
+    ''' Queued job. The analysis always runs, even when the listing failed. The download
     ''' starts only if nothing asked for a cancel meanwhile.
     ''' </summary>
     Private Sub AnalyzeOnStartDownload()
@@ -485,9 +481,7 @@ Public Class frmPictureStatus
     End Sub
 
     Private Sub StartDownloadJob()
-        Dim MyNewThreadInstance As New System.Threading.Thread(AddressOf DownloadJob)
-
-        MyNewThreadInstance.Start()
+        BeginInvoke(New MethodInvoker(AddressOf DownloadJob))
     End Sub
 
     ''' <summary>
@@ -1542,7 +1536,7 @@ Public Class frmPictureStatus
 
 
             ' The current row stays "On queue". The list is saved, the loop is told to end, and
-            ' LoginLoop starts on a new thread. On success OnLoginEvent starts DownloadJob again,
+            ' LoginLoop is queued. On success OnLoginEvent starts DownloadJob again,
             ' which resumes at the first queued row.
             If DownloadOK = False Then
                 If DownloadActive Then
@@ -1636,8 +1630,8 @@ Public Class frmPictureStatus
     ''' </summary>
     Private Sub DisplayPicture()
         Try
-            'create image from filename
-            Dim newImage As System.Drawing.Image = System.Drawing.Image.FromFile(downloadlocalpath)
+            'create image from filename, read through File so that Mono maps the "\" in the path
+            Dim newImage As System.Drawing.Image = System.Drawing.Image.FromStream(New MemoryStream(File.ReadAllBytes(downloadlocalpath)))
             Try
                 'assign image to picturebox
                 Viewer1.Image = newImage
@@ -2354,15 +2348,13 @@ Public Class frmPictureStatus
 
     Public Sub TryToLoginToFTP()
 
-        Dim MyNewThreadInstance As New System.Threading.Thread(AddressOf LoginLoop)
-
-        MyNewThreadInstance.Start()
+        BeginInvoke(New MethodInvoker(AddressOf LoginLoop))
 
     End Sub
 
     ''' <summary>
     ''' Retries the connection up to "partnerretries" times, waiting "partnerinterval" seconds
-    ''' between failures. It runs on its own thread and reports through LoginEvent.
+    ''' between failures. It is queued on the form's thread and reports through LoginEvent.
     ''' </summary>
     Public Sub LoginLoop()
         Dim loginAttempts As Integer = 0
@@ -2591,7 +2583,7 @@ Public Class frmPictureStatus
 
 
     ''' <summary>
-    ''' On success, puts the buttons back into download state and starts a new DownloadJob thread. A
+    ''' On success, puts the buttons back into download state and queues a new DownloadJob. A
     ''' failed login only updates the status text.
     ''' </summary>
     Public Sub OnLoginEvent(ByVal sender As Object, ByVal e As frmPictureStatus.LoginEventArgs)
@@ -2879,16 +2871,13 @@ Public Class frmPictureStatus
 #End Region
 
     Private Sub btnAnalyzeAgain_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnAnalyzeAgain.Click
-        'put all the code into a thread and fire it up
+        'queue the check
 
-        Dim MyNewThreadInstance As New System.Threading.Thread(AddressOf CheckAgain)
-
-        ' Start the thread which will run the method "CheckAgain"
-        MyNewThreadInstance.Start()
+        BeginInvoke(New MethodInvoker(AddressOf CheckAgain))
     End Sub
 
     ''' <summary>
-    ''' Runs on a worker thread. It checks every queued row against the database again and marks
+    ''' Queued job. It checks every queued row against the database again and marks
     ''' rows found there as "Have file", then saves the list.
     ''' </summary>
     Private Sub CheckAgain()

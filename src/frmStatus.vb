@@ -19,8 +19,9 @@ Public Class frmStatus
 
         'This call is required by the Windows Form Designer.
         InitializeComponent()
-        ' Analysis, download and login run on their own threads and write straight to controls.
-        ' With this check off, WinForms does not throw on those cross-thread calls.
+        ' Analysis, download and login are queued onto the form's thread with BeginInvoke, as
+        ' Mono's X11 driver hangs when another thread scrolls a list view. The FTP component keeps
+        ' the form responsive through DoEvents meanwhile.
         System.Windows.Forms.Control.CheckForIllegalCrossThreadCalls = False
 
         InitializeExtendedStatusBar()
@@ -338,20 +339,18 @@ Public Class frmStatus
         ByVal e As System.EventArgs _
     ) Handles btnSearchFTPAgain.Click
         ' Clears a cancel left over from an earlier stop, or the new listing would end at its
-        ' first entry. The listing runs on the calling thread; only the analysis moves to a
-        ' worker.
+        ' first entry. The listing runs at once; the analysis is queued.
         CancelDownloadRequested = False
         GetFileListFromFTP()
         AnalyzeOnButtonSearchAgainJob()
     End Sub
 
     Private Sub AnalyzeOnButtonSearchAgainJob()
-        Dim MyNewThreadInstance As New System.Threading.Thread(AddressOf AnalyzeOnButtonSearchAgain)
-        MyNewThreadInstance.Start()
+        BeginInvoke(New MethodInvoker(AddressOf AnalyzeOnButtonSearchAgain))
     End Sub
 
     ''' <summary>
-    ''' Worker thread body. It analyses the fresh listing, shows the queue and writes the queue back
+    ''' Queued job. It analyses the fresh listing, shows the queue and writes the queue back
     ''' to disk, in that order.
     ''' </summary>
     Private Sub AnalyzeOnButtonSearchAgain()
@@ -427,21 +426,18 @@ Public Class frmStatus
             Call StartDownloadJob()
         Else
             Call GetFileListFromFTP()
-            ' A first run lists the site here and then hands analysis and download to one worker
-            ' thread.
+            ' A first run lists the site here and then queues analysis and download as one job.
             Call AnalyzeOnStartDownloadJob()
         End If
     End Sub
 
     Private Sub AnalyzeOnStartDownloadJob()
-        Dim MyNewThreadInstance As New System.Threading.Thread(AddressOf AnalyzeOnStartDownload)
-
-        MyNewThreadInstance.Start()
+        BeginInvoke(New MethodInvoker(AddressOf AnalyzeOnStartDownload))
     End Sub
 
 
     ''' <summary>
-    ''' Worker thread body. The analysis always runs, even when the listing failed. The download
+    ''' Queued job. The analysis always runs, even when the listing failed. The download
     ''' starts only if nothing asked for a cancel meanwhile.
     ''' </summary>
     Private Sub AnalyzeOnStartDownload()
@@ -476,9 +472,7 @@ Public Class frmStatus
     End Sub
 
     Private Sub StartDownloadJob()
-        Dim MyNewThreadInstance As New System.Threading.Thread(AddressOf DownloadJob)
-
-        MyNewThreadInstance.Start()
+        BeginInvoke(New MethodInvoker(AddressOf DownloadJob))
     End Sub
 
     ''' <summary>
@@ -1445,7 +1439,7 @@ Public Class frmStatus
 
 
             ' The current row stays "On queue". The list is saved, the loop is told to end, and
-            ' LoginLoop starts on a new thread. On success OnLoginEvent starts DownloadJob again,
+            ' LoginLoop is queued. On success OnLoginEvent starts DownloadJob again,
             ' which resumes at the first queued row.
             If DownloadOK = False Then
                 If DownloadActive Then
@@ -2166,15 +2160,13 @@ Public Class frmStatus
 
     Public Sub TryToLoginToFTP()
 
-        Dim MyNewThreadInstance As New System.Threading.Thread(AddressOf LoginLoop)
-
-        MyNewThreadInstance.Start()
+        BeginInvoke(New MethodInvoker(AddressOf LoginLoop))
 
     End Sub
 
     ''' <summary>
     ''' Retries the connection up to "partnerretries" times, waiting "partnerinterval" seconds
-    ''' between failures. It runs on its own thread and reports through LoginEvent.
+    ''' between failures. It is queued on the form's thread and reports through LoginEvent.
     ''' </summary>
     Public Sub LoginLoop()
         Dim loginAttempts As Integer = 0
@@ -2403,7 +2395,7 @@ Public Class frmStatus
 
 
     ''' <summary>
-    ''' On success, puts the buttons back into download state and starts a new DownloadJob thread. A
+    ''' On success, puts the buttons back into download state and queues a new DownloadJob. A
     ''' failed login only updates the status text.
     ''' </summary>
     Public Sub OnLoginEvent(ByVal sender As Object, ByVal e As frmStatus.LoginEventArgs)
@@ -2691,16 +2683,13 @@ Public Class frmStatus
 #End Region
 
     Private Sub btnAnalyzeAgain_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnAnalyzeAgain.Click
-        'put all the code into a thread and fire it up
+        'queue the check
 
-        Dim MyNewThreadInstance As New System.Threading.Thread(AddressOf CheckAgain)
-
-        ' Start the thread which will run the method "CheckAgain"
-        MyNewThreadInstance.Start()
+        BeginInvoke(New MethodInvoker(AddressOf CheckAgain))
     End Sub
 
     ''' <summary>
-    ''' Runs on a worker thread. It checks every queued row against the database again and marks
+    ''' Queued job. It checks every queued row against the database again and marks
     ''' rows found there as "Have file", then saves the list.
     ''' </summary>
     Private Sub CheckAgain()

@@ -142,12 +142,14 @@ Namespace Global.Dart.PowerTCP.SecureFtp
             RaiseEvent ConnectedChanged(Me, EventArgs.Empty)
         End Sub
 
-        ' FluentFTP writes "Command:  X" for what is sent and "Response: X" for each reply.
+        ' FluentFTP logs "Command:  X" for what is sent and "Response: X" for each reply.
         Private Sub OnLog(ByVal level As FtpTraceLevel, ByVal message As String)
             Dim text As String = Nothing
             If message.StartsWith("Command:") Then text = message.Substring(8).Trim()
             If message.StartsWith("Response:") Then text = message.Substring(9).Trim()
             If text Is Nothing Then Exit Sub
+            ' Replies carry FluentFTP's timing, as in "226 Transfer complete. [8ms]"
+            text = System.Text.RegularExpressions.Regex.Replace(text, " \[[^\]]*\]$", "")
             Dim args As New SegmentEventArgs
             args.Segment = text & vbCrLf
             RaiseEvent Trace(Me, args)

@@ -104,6 +104,32 @@ Public Module Helpers
         Return name
     End Function
 
+    ''' <summary>
+    ''' Writes a JPEG picture; noise makes it large, a plain one stays small.
+    ''' </summary>
+    Public Sub WritePicture(ByVal file As String, ByVal size As Integer, Optional ByVal noise As Boolean = False)
+        Directory.CreateDirectory(Path.GetDirectoryName(file))
+        Dim random As New Random(size)
+        Using picture As New Drawing.Bitmap(size, size)
+            For x As Integer = 0 To size - 1
+                For y As Integer = 0 To size - 1
+                    picture.SetPixel(x, y, If(noise, Drawing.Color.FromArgb(random.Next(256), random.Next(256), random.Next(256)), Drawing.Color.FromArgb(x * 8 Mod 256, 0, 0)))
+                Next
+            Next
+            picture.Save(file, Drawing.Imaging.ImageFormat.Jpeg)
+        End Using
+    End Sub
+
+    ''' <summary>
+    ''' The checksum the program stores: MD5 of the file's first bytes in Base64, w and W read as V.
+    ''' </summary>
+    Public Function StoredMD5(ByVal file As String) As String
+        Dim bytes() As Byte = IO.File.ReadAllBytes(file)
+        If bytes.Length > 250001 Then ReDim Preserve bytes(250000)
+        Dim hash As String = Convert.ToBase64String(Security.Cryptography.MD5.Create().ComputeHash(bytes))
+        Return hash.Replace("w"c, "V"c).Replace("W"c, "V"c)
+    End Function
+
     Public Function OpenForm(Of T As Form)() As T
         For Each form As Form In Application.OpenForms
             If TypeOf form Is T Then Return CType(form, T)
