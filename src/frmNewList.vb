@@ -368,7 +368,8 @@ Public Class frmNewList
         ' start gives "C:\Photos\".
         Dim sPathCurrent As String = oParent.FullPath + "\"
         Dim dummyString As String = sPathCurrent
-        sPathCurrent = dummyString.TrimStart("\")
+        ' The Linux root "/" joins its children as "/\tmp", which reads as "//tmp"; "/\" is made "/".
+        sPathCurrent = dummyString.TrimStart("\").Replace("/\", "/")
         Dim d As IO.DirectoryInfo
         Dim di As New IO.DirectoryInfo(sPathCurrent) 'Current Directory
         Dim aryDir As String() 'Folders in current directory
@@ -446,7 +447,7 @@ Public Class frmNewList
         'this code was not complete - changed to really check the dirs in the listview
         Dim shouldBeFound As String
         Dim shouldBeChecked As String
-        evalString = evalString.TrimStart("\")
+        evalString = evalString.TrimStart("\").Replace("/\", "/")
         For Each lvwDirItem In Me.lvwDirectories.Items
             ' Items are stored padded with spaces, so each comparison trims the end to get the
             ' path back.
@@ -528,7 +529,7 @@ Public Class frmNewList
         'check the listview and not the name of a node in the dirtree
         Dim shouldBeFound As String
         Dim shouldBeChecked As String
-        evalString = evalString.TrimStart("\")
+        evalString = evalString.TrimStart("\").Replace("/\", "/")
 
         For Each lvwDirItem In Me.lvwDirectories.Items
             shouldBeFound = lvwDirItem.Text.trimend
@@ -606,7 +607,6 @@ Public Class frmNewList
     End Sub
 
     Private Sub btnRemoveAll_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnRemoveAll.Click
-        Dim objItem As Object
 
         'button event to remove all selected directories
         If lvwDirectories.Items.Count = 0 Then
@@ -614,9 +614,7 @@ Public Class frmNewList
             Dim theMessage As String = "No directories to remove"
             MessageBox.Show(Me, theMessage, theCaption, MessageBoxButtons.OK, MessageBoxIcon.Stop)
         Else
-            For Each objItem In lvwDirectories.Items
-                lvwDirectories.Items.RemoveAt(0)
-            Next
+            lvwDirectories.Items.Clear()
 
         End If
 
@@ -719,7 +717,8 @@ Public Class frmNewList
             End If
 
             'perform work at list level
-            Dim lvwDirInfo As New DirectoryInfo(lsvItem.Text)
+            ' The list text is padded with spaces, which Linux keeps in a path; they are trimmed here.
+            Dim lvwDirInfo As New DirectoryInfo(lsvItem.Text.TrimEnd())
             Dim FilesInArray As FileInfo()
             Dim lvwFileInfo As FileInfo
 

@@ -70,9 +70,8 @@ Public Module Helpers
         AddHandler answer.Tick, Sub()
                                     For Each form As Form In Application.OpenForms
                                         If form.GetType().Name.Contains("MessageBox") Then
-                                            For Each control As Control In AllControls(form)
-                                                If TypeOf control Is Label Then seen.Add(control.Text)
-                                            Next
+                                            ' Mono's message box draws its text itself and keeps it in msgbox_text.
+                                            seen.Add(CStr(form.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(form)))
                                             For Each control As Control In AllControls(form)
                                                 If TypeOf control Is Button AndAlso control.Text.Replace("&", "") = buttonText Then
                                                     CType(control, Button).PerformClick()
@@ -130,11 +129,11 @@ Public Module Helpers
         Return hash.Replace("w"c, "V"c).Replace("W"c, "V"c)
     End Function
 
+    ''' <summary>
+    ''' The newest open form of the type.
+    ''' </summary>
     Public Function OpenForm(Of T As Form)() As T
-        For Each form As Form In Application.OpenForms
-            If TypeOf form Is T Then Return CType(form, T)
-        Next
-        Return Nothing
+        Return Application.OpenForms.OfType(Of T)().LastOrDefault()
     End Function
 
     ''' <summary>

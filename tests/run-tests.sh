@@ -5,6 +5,8 @@ set -u
 cd "$(dirname "$0")"
 export HOOVER_DB_PORT=${HOOVER_DB_PORT:-3306} HOOVER_FTP_PORT=${HOOVER_FTP_PORT:-2121}
 export HOOVER_FTP_ROOT=${HOOVER_FTP_ROOT:-/tmp/hoover-ftp} MONO_IOMAP=all
+# The test host runs from the SDK's folder, so Mono is told where the kernel32 stand-in lies.
+export LD_LIBRARY_PATH="$PWD/bin/Debug/net48${LD_LIBRARY_PATH:+:$LD_LIBRARY_PATH}"
 db=/tmp/hoover-db
 rm -rf "$db" "$HOOVER_FTP_ROOT" && mkdir -p "$db" "$HOOVER_FTP_ROOT"
 mariadb-install-db --no-defaults --user=root --datadir="$db/data" >"$db/install.log" 2>&1 || { cat "$db/install.log"; exit 1; }
