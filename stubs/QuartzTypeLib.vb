@@ -24,7 +24,7 @@ Namespace Global.QuartzTypeLib
         Private running As Boolean
 
         ''' <summary>
-        ''' Reads the clip's length in seconds: from the byte rate of a WAV header, else at 128 kbit/s.
+        ''' Reads the clip's length in seconds: from a WAV header, else at 128 kbit/s.
         ''' A missing or unreadable file throws.
         ''' </summary>
         Public Sub RenderFile(ByVal strFilename As String) Implements IMediaControl.RenderFile
@@ -32,10 +32,12 @@ Namespace Global.QuartzTypeLib
                 Dim header(43) As Byte
                 Dim count As Integer = fs.Read(header, 0, header.Length)
                 Dim bytesPerSecond As Integer = 16000
+                Dim soundLength As Long = fs.Length
                 If count = 44 AndAlso System.Text.Encoding.ASCII.GetString(header, 8, 4) = "WAVE" Then
                     bytesPerSecond = Math.Max(1, BitConverter.ToInt32(header, 28))
+                    soundLength = BitConverter.ToInt32(header, 40)
                 End If
-                clipLength = fs.Length / bytesPerSecond
+                clipLength = soundLength / bytesPerSecond
             End Using
         End Sub
 

@@ -60,7 +60,7 @@ Public Class CollectionTests
         NewTable("overlap")
         Directory.CreateDirectory(Path.Combine(folder, "a", "b"))
         Dim seen As New List(Of String)
-        Using answer As Timer = AnswerMessageBoxes("OK", seen)
+        Using answer As Timer = AnswerDialogs("OK", seen)
             Using main As New FTPHoover.frmMain
                 Using builder As FTPHoover.frmNewList = OpenBuilder(main, 0)
                     SelectFolder(builder, Path.Combine(folder, "a"))

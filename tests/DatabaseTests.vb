@@ -20,7 +20,7 @@ Public Class DatabaseTests
         Dim database As String = "hoovernew" & Guid.NewGuid().ToString("N").Substring(0, 6)
         NewWorkFolder()
         Dim seen As New List(Of String)
-        Using answer As Timer = AnswerMessageBoxes("Yes", seen)
+        Using answer As Timer = AnswerDialogs("Yes", seen)
             Using main As New FTPHoover.frmMain
                 Using setup As FTPHoover.frmDB = OpenSetup(main)
                     setup.tbxMySQLDatabase.Text = database

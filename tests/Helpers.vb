@@ -61,24 +61,27 @@ Public Module Helpers
     End Sub
 
     ''' <summary>
-    ''' Answers every message box that opens while the returned timer runs by clicking the named
-    ''' button, and records their texts.
+    ''' While the returned timer runs, answers each message box or file dialog that opens by
+    ''' clicking the named button, after typing fileName into a file dialog, and records the
+    ''' message boxes' texts.
     ''' </summary>
-    Public Function AnswerMessageBoxes(ByVal buttonText As String, ByVal seen As List(Of String)) As Timer
+    Public Function AnswerDialogs(ByVal buttonText As String, ByVal seen As List(Of String), Optional ByVal fileName As String = Nothing) As Timer
         Dim answer As New Timer
         answer.Interval = 200
         AddHandler answer.Tick, Sub()
-                                    For Each form As Form In Application.OpenForms
-                                        If form.GetType().Name.Contains("MessageBox") Then
-                                            ' Mono's message box draws its text itself and keeps it in msgbox_text.
-                                            seen.Add(CStr(form.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(form)))
-                                            For Each control As Control In AllControls(form)
-                                                If TypeOf control Is Button AndAlso control.Text.Replace("&", "") = buttonText Then
-                                                    CType(control, Button).PerformClick()
-                                                    Exit Sub
-                                                End If
+                                    For Each form As Form In Application.OpenForms.Cast(Of Form)().ToList()
+                                        If form.GetType().Namespace <> "System.Windows.Forms" Then Continue For
+                                        ' Mono's message box draws its text itself and keeps it in msgbox_text.
+                                        Dim text As Reflection.FieldInfo = form.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+                                        If text IsNot Nothing Then seen.Add(CStr(text.GetValue(form)))
+                                        Dim controls As List(Of Control) = AllControls(form)
+                                        If fileName IsNot Nothing Then
+                                            For Each box As ComboBox In controls.OfType(Of ComboBox)().Where(Function(c) c.DropDownStyle = ComboBoxStyle.DropDown)
+                                                box.Text = fileName
                                             Next
                                         End If
+                                        Dim button As Button = controls.OfType(Of Button)().FirstOrDefault(Function(b) b.Text.Replace("&", "") = buttonText)
+                                        If button IsNot Nothing Then button.PerformClick()
                                     Next
                                 End Sub
         answer.Start()
