@@ -30,8 +30,9 @@ Public Class ExtendedStatusBar
         progressBar.SetBounds(right - width + 2, 3, width - 4, ClientSize.Height - 5)
     End Sub
 
-    Protected Overrides Sub OnResize(ByVal e As EventArgs)
-        MyBase.OnResize(e)
+    ' Layout also follows the form's scaling, which would otherwise move the bar out of its panel.
+    Protected Overrides Sub OnLayout(ByVal e As LayoutEventArgs)
+        MyBase.OnLayout(e)
         PlaceProgressBar()
     End Sub
 

@@ -138,7 +138,14 @@ Namespace Global.Dart.PowerTCP.SecureFtp
             Using probe As New System.Net.Sockets.TcpClient
                 probe.Connect(Server, ServerPort)
             End Using
-            client.Connect()
+            Try
+                client.Connect()
+            Catch
+                ' A refused login leaves the socket open; the next command must log in again.
+                client.Dispose()
+                client = Nothing
+                Throw
+            End Try
             RaiseEvent ConnectedChanged(Me, EventArgs.Empty)
         End Sub
 

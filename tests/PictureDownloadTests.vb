@@ -67,6 +67,30 @@ Public Class PictureDownloadTests
     End Sub
 
     <Fact>
+    Public Sub FailedLoginIsRetriedThenTheAccountDisabled()
+        Dim folder As String = NewWorkFolder()
+        Dim usersIni As String = Path.Combine(folder, "Users.ini")
+        File.WriteAllLines(usersIni, New String() {"[other]", "Enabled=1", "[partner]", "Enabled=1"})
+        Using window As New FTPHoover.frmPictureStatus
+            window.FTPServer = "127.0.0.1"
+            window.FTPServerPort = FtpPort
+            window.FTPUsername = "hoover"
+            window.FTPPassword = "wrong"
+            window.FTPServerName = "partner"
+            window.serverType = "BPFTP"
+            window.htOptions("partnerretries") = "2"
+            window.htOptions("partnerinterval") = "0"
+            window.htOptions("ftpban") = "yes"
+            window.htOptions("ftpdirectory") = folder
+            window.Show()
+            window.LoginLoop()
+            Assert.Equal("Failed to login. Disabled user account partner", window.sbStatus.Panels(0).Text)
+            Assert.Equal(2, window.lvwUpdateLog.Items.Cast(Of ListViewItem)().Count(Function(i) i.Text.EndsWith(" to login to 127.0.0.1 failed")))
+        End Using
+        Assert.Equal(New String() {"[other]", "Enabled=1", "[partner]", "Enabled=0", "Enabled=1"}, File.ReadAllLines(usersIni))
+    End Sub
+
+    <Fact>
     Public Sub Gene6AccountIsDisabledInItsOwnIni()
         Dim folder As String = NewWorkFolder()
         Dim ini As String = Path.Combine(folder, "partner.ini")
