@@ -134,4 +134,26 @@ Public Class MainWindowTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub DebugLogTabListsDatabaseErrors()
+        NewWorkFolder("getmovies|avi:", "mysqlmovietable|movies")
+        FTPHoover.My.MySettings.Default("DebugApplication") = True
+        Try
+            Using main As New FTPHoover.frmMain
+                main.Show()
+                Assert.Equal("Log", main.TabControl1.TabPages(3).Text)
+                SaveTrader(main, "debug")
+                main.htOptions("mysqlport") = "1"
+                main.btnStartDownload.PerformClick()
+                Assert.Equal("Failed to open connection to MySQL server", main.lbxLog.Items(0))
+                main.TabControl1.SelectedIndex = 3
+                Assert.True(main.miClearLog.Visible)
+                main.miClearLog.PerformClick()
+                Assert.Empty(main.lbxLog.Items)
+            End Using
+        Finally
+            FTPHoover.My.MySettings.Default("DebugApplication") = False
+        End Try
+    End Sub
+
 End Class
