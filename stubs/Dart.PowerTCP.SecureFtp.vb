@@ -40,7 +40,6 @@ Namespace Global.Dart.PowerTCP.SecureFtp
     End Class
 
     Public Class FtpFile
-        Public LocalFile As String
     End Class
 
     Public Class ListEntry
@@ -96,9 +95,6 @@ Namespace Global.Dart.PowerTCP.SecureFtp
         Private client As FtpClient
         Private abortRequested As Boolean
         Private busyCount As Integer
-
-        Public Sub New()
-        End Sub
 
         Public Sub New(ByVal container As IContainer)
             container.Add(Me)
@@ -248,9 +244,7 @@ Namespace Global.Dart.PowerTCP.SecureFtp
                         Pump()
                     End Sub)
                 If status = FtpStatus.Failed Then Throw New Exception("Download of " & remoteFile & " failed")
-                Dim result As New FtpFile
-                result.LocalFile = localFile
-                Return result
+                Return New FtpFile
             Finally
                 busyCount -= 1
             End Try
