@@ -4,10 +4,7 @@ Public Class CollectionTests
     ''' Opens the collection builder from Setup and Maintain for the given table type.
     ''' </summary>
     Private Function OpenBuilder(ByVal main As FTPHoover.frmMain, ByVal tableIndex As Integer) As FTPHoover.frmNewList
-        main.Show()
-        main.TabControl1.SelectedTab = main.TabOptions
-        main.btnDBSetup.PerformClick()
-        Dim setup As FTPHoover.frmDB = OpenForm(Of FTPHoover.frmDB)()
+        Dim setup As FTPHoover.frmDB = OpenSetup(main)
         setup.cbTableSelection.SelectedIndex = tableIndex
         setup.btnCreateCollection.PerformClick()
         Dim builder As FTPHoover.frmNewList = OpenForm(Of FTPHoover.frmNewList)()

@@ -1,12 +1,5 @@
 Public Class DatabaseTests
 
-    Private Function OpenSetup(ByVal main As FTPHoover.frmMain) As FTPHoover.frmDB
-        main.Show()
-        main.TabControl1.SelectedTab = main.TabOptions
-        main.btnDBSetup.PerformClick()
-        Return OpenForm(Of FTPHoover.frmDB)()
-    End Function
-
     Private Function LogLines(ByVal list As ListView) As List(Of String)
         Dim result As New List(Of String)
         For Each item As ListViewItem In list.Items

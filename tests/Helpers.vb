@@ -133,6 +133,16 @@ Public Module Helpers
     End Function
 
     ''' <summary>
+    ''' Opens Setup and Maintain from the Global options tab.
+    ''' </summary>
+    Public Function OpenSetup(ByVal main As FTPHoover.frmMain) As FTPHoover.frmDB
+        main.Show()
+        main.TabControl1.SelectedTab = main.TabOptions
+        main.btnDBSetup.PerformClick()
+        Return OpenForm(Of FTPHoover.frmDB)()
+    End Function
+
+    ''' <summary>
     ''' The newest open form of the type.
     ''' </summary>
     Public Function OpenForm(Of T As Form)() As T
