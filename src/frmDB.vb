@@ -37,6 +37,7 @@ Public Class frmDB
         MyBase.New()
         'This call is required by the Windows Form Designer.
         InitializeComponent()
+        ScaleForm(Me)
         'Add any initialization after the InitializeComponent() call
         InitializeExtendedStatusBar()
         ' GetCollectionCount, EraseSpecial and CopySpecial run on worker threads and read and

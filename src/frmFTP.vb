@@ -53,6 +53,7 @@ Public Class frmFTP
 
     Public Sub New()
         InitializeComponent()
+        ScaleForm(Me)
         ' The FTP tab shows first, so Clear log starts hidden until the Log tab is selected.
         miClearlog.Visible = False
     End Sub

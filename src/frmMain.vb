@@ -123,6 +123,7 @@ Partial Public Class frmMain
         MyBase.New()
 
         InitializeComponent()
+        ScaleForm(Me)
 
         If Not My.Settings.DebugApplication Then
             ' Removes whatever page sits at index 3, so reordering tabs in the designer changes

@@ -25,6 +25,7 @@ Public Class frmNewList
 
         'This call is required by the Windows Form Designer.
         InitializeComponent()
+        ScaleForm(Me)
 
         'Add any initialization after the InitializeComponent() call
         Me.InitializeExtendedStatusBar()

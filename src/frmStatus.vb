@@ -19,6 +19,7 @@ Public Class frmStatus
 
         'This call is required by the Windows Form Designer.
         InitializeComponent()
+        ScaleForm(Me)
         ' Analysis, download and login are queued onto the form's thread with BeginInvoke, as
         ' Mono's X11 driver hangs when another thread scrolls a list view. The FTP component keeps
         ' the form responsive through DoEvents meanwhile.

@@ -10,6 +10,8 @@ Public Class MainWindowTests
                 names.Add(page.Text)
             Next
             Assert.Equal(New String() {"FTP sites", "Global options", "Sound"}, names.ToArray())
+            ' Anchored Bottom|Right, it stays inside its page once the form is scaled
+            Assert.True(main.TabFTPSite.ClientRectangle.Contains(main.btnExit.Bounds))
         End Using
     End Sub
 
