@@ -145,17 +145,21 @@ Namespace Global.Dart.PowerTCP.SecureFtp
             RaiseEvent ConnectedChanged(Me, EventArgs.Empty)
         End Sub
 
-        ' FluentFTP logs "Command:  X" for what is sent and "Response: X" for each reply.
+        ' FluentFTP logs "Command:  X" for what is sent and "Response: X" for each reply line; the
+        ' lines of a multi-line reply come in one message, split by line feeds. Each line is handed
+        ' on as a segment of its own, ended by CR LF.
         Private Sub OnLog(ByVal level As FtpTraceLevel, ByVal message As String)
-            Dim text As String = Nothing
-            If message.StartsWith("Command:") Then text = message.Substring(8).Trim()
-            If message.StartsWith("Response:") Then text = message.Substring(9).Trim()
-            If text Is Nothing Then Exit Sub
-            ' Replies carry FluentFTP's timing, as in "226 Transfer complete. [8ms]"
-            text = System.Text.RegularExpressions.Regex.Replace(text, " \[[^\]]*\]$", "")
-            Dim args As New SegmentEventArgs
-            args.Segment = text & vbCrLf
-            RaiseEvent Trace(Me, args)
+            For Each line As String In message.Split(ControlChars.Lf)
+                Dim text As String = Nothing
+                If line.StartsWith("Command:") Then text = line.Substring(8).Trim()
+                If line.StartsWith("Response:") Then text = line.Substring(9).Trim()
+                If text Is Nothing Then Continue For
+                ' Replies carry FluentFTP's timing, as in "226 Transfer complete. [8ms]"
+                text = System.Text.RegularExpressions.Regex.Replace(text, " \[[^\]]*\]$", "")
+                Dim args As New SegmentEventArgs
+                args.Segment = text & vbCrLf
+                RaiseEvent Trace(Me, args)
+            Next
         End Sub
 
         Private Sub Pump()
@@ -167,6 +171,9 @@ Namespace Global.Dart.PowerTCP.SecureFtp
             Try
                 EnsureConnected()
                 Dim reply As FtpReply = client.Execute(command)
+                ' FluentFTP remembers its working folder, and lists it for an empty path. Any command
+                ' may have changed it (CDUP, a typed CWD), so the next listing asks the server.
+                client.Status.LastWorkingDir = Nothing
                 If Not reply.Success Then Throw New FtpCommandException(reply)
                 Dim result As New Invoke
                 result.Response = reply.Code & " " & reply.Message

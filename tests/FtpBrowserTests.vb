@@ -13,11 +13,16 @@ Public Class FtpBrowserTests
         Return result
     End Function
 
+    Private Sub Enter(ByVal browser As FTPHoover.frmFTP, ByVal name As String)
+        browser.lvwFTP.Items(Names(browser.lvwFTP).IndexOf(name)).Selected = True
+        browser.GetType().GetMethod("OnDoubleClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(browser.lvwFTP, New Object() {EventArgs.Empty})
+    End Sub
+
     <Fact>
     Public Sub LoginCheckListsAndSavesTheStartFolder()
         Dim folder As String = NewWorkFolder()
         Dim site As String = NewFtpFolder()
-        Directory.CreateDirectory(Path.Combine(FtpRoot, site, "movies"))
+        Directory.CreateDirectory(Path.Combine(FtpRoot, site, "movies", "deeper"))
         File.WriteAllText(Path.Combine(FtpRoot, site, "readme.txt"), "12345")
         Using main As New FTPHoover.frmMain
             main.Show()
@@ -26,8 +31,7 @@ Public Class FtpBrowserTests
                 Assert.Contains(site, Names(browser.lvwFTP))
                 Assert.Equal("/", browser.tbxCurrentDirectory.Text)
 
-                browser.lvwFTP.Items(Names(browser.lvwFTP).IndexOf(site)).Selected = True
-                browser.GetType().GetMethod("OnDoubleClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(browser.lvwFTP, New Object() {EventArgs.Empty})
+                Enter(browser, site)
                 Assert.Equal("/" & site, browser.tbxCurrentDirectory.Text)
                 Assert.Equal(New String() {"movies", "readme.txt"}, Names(browser.lvwFTP).OrderBy(Function(n) n).ToArray())
                 Assert.Equal("5", browser.lvwFTP.Items(Names(browser.lvwFTP).IndexOf("readme.txt")).SubItems(1).Text)
@@ -40,13 +44,21 @@ Public Class FtpBrowserTests
                 browser.btnStartFolder.PerformClick()
                 Assert.Equal("/" & site & "/movies", browser.tbxStartFolder.Text)
 
+                Enter(browser, "movies")
+                Assert.Equal(New String() {"deeper"}, Names(browser.lvwFTP).ToArray())
+                browser.btnUpFTP.PerformClick()
+                Assert.Equal("/" & site, browser.tbxCurrentDirectory.Text)
+                Assert.Equal(New String() {"movies", "readme.txt"}, Names(browser.lvwFTP).OrderBy(Function(n) n).ToArray())
                 browser.btnUpFTP.PerformClick()
                 Assert.Equal("/", browser.tbxCurrentDirectory.Text)
+                Assert.Contains(site, Names(browser.lvwFTP))
 
+                ' A multi-line reply is logged one line a row
                 browser.TabControl1.SelectedIndex = 1
-                browser.tbxFTPCommandInput2.Text = "SYST"
+                browser.tbxFTPCommandInput2.Text = "STAT"
                 browser.btnFTPCommandExecute2.PerformClick()
-                Assert.Contains(Names(browser.lvwFTPServerMessages), Function(line) line.StartsWith("215 "))
+                Assert.Contains(Names(browser.lvwFTPServerMessages), Function(line) line.StartsWith("211-") AndAlso Not line.Contains(vbLf))
+                Assert.True(browser.btnFTPLogExit.Parent.ClientRectangle.Contains(browser.btnFTPLogExit.Bounds))
 
                 browser.btnFTPLogExit.PerformClick()
             End Using
