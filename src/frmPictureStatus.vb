@@ -1280,9 +1280,9 @@ Public Class frmPictureStatus
         sbStatus.progressBar.Value = 0
         sbStatus.progressBar.Update()
 
-        ' After a transfer error DownloadOK stays False. The buttons then keep their download
+        ' After a transfer error ReportSpecialError is set. The buttons then keep their download
         ' state while LoginLoop retries.
-        If DownloadOK Then
+        If Not ReportSpecialError Then
             btnDownload.Text = "Start download"
             btnAnalyzeAgain.Enabled = True
             btnSearchFTPAgain.Enabled = True
@@ -1501,8 +1501,9 @@ Public Class frmPictureStatus
                 FTPException(exceptionType, ex)
 
                 ' FTPLogString holds the last trace line from Ftp2_Trace, normally the server's
-                ' error reply. The reply text decides how the failure is classified.
-                Dim logText As String = FTPLogString
+                ' error reply, or Nothing when no line has come yet (server down). The reply text
+                ' decides how the failure is classified.
+                Dim logText As String = If(FTPLogString, "")
                 logText = logText.Replace(CarriageReturn, " ")
                 logText = logText.Replace(LineFeed, " ")
                 logText = logText.ToLower
@@ -2071,7 +2072,6 @@ Public Class frmPictureStatus
 
                 If ItsAHotListFile Then
                     Me.removeIndex = lvwDuplicateItem.Index()
-                    Me.lvwDuplicateItem = lvwStatus.Items.Item(removeIndex).Clone()
                     Me.lvwStatus.Items.Item(removeIndex).Remove()
                     ' Each hotlist row is moved to index 0. A later hot row therefore lands above
                     ' an earlier one: hot rows A then B end up as B, A, rest.

@@ -1254,9 +1254,9 @@ Public Class frmStatus
         sbStatus.progressBar.Value = 0
         sbStatus.progressBar.Update()
 
-        ' After a transfer error DownloadOK stays False. The buttons then keep their download
+        ' After a transfer error ReportSpecialError is set. The buttons then keep their download
         ' state while LoginLoop retries.
-        If DownloadOK Then
+        If Not ReportSpecialError Then
             btnDownload.Text = "Start download"
             btnAnalyzeAgain.Enabled = True
             btnSearchFTPAgain.Enabled = True
@@ -1404,8 +1404,9 @@ Public Class frmStatus
                 FTPException(exceptionType, ex)
 
                 ' FTPLogString holds the last trace line from Ftp2_Trace, normally the server's
-                ' error reply. The reply text decides how the failure is classified.
-                Dim logText As String = FTPLogString
+                ' error reply, or Nothing when no line has come yet (server down). The reply text
+                ' decides how the failure is classified.
+                Dim logText As String = If(FTPLogString, "")
                 logText = logText.Replace(CarriageReturn, " ")
                 logText = logText.Replace(LineFeed, " ")
                 logText = logText.ToLower

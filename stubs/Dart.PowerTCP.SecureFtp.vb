@@ -163,7 +163,7 @@ Namespace Global.Dart.PowerTCP.SecureFtp
         End Sub
 
         Private Sub Pump()
-            If DoEvents AndAlso Application.MessageLoop Then Application.DoEvents()
+            If DoEvents Then Application.DoEvents()
         End Sub
 
         Private Function Execute(ByVal command As String) As Invoke

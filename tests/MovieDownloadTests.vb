@@ -38,6 +38,61 @@ Public Class MovieDownloadTests
                 WaitFor(Function() window.sbStatus.Panels(0).Text = "No new files to download found")
                 Assert.Equal(2, window.lvwStatus.Items.Count)
             End Using
+
+            ' A new window on the saved list has nothing to fetch, and ends ready for another run
+            main.btnStartDownload.PerformClick()
+            Using window As FTPHoover.frmStatus = OpenForm(Of FTPHoover.frmStatus)()
+                window.btnDownload.PerformClick()
+                WaitFor(Function() Not window.DownloadActive)
+                Assert.Equal("Download complete.", window.sbStatus.Panels(0).Text)
+                Assert.Equal("Start download", window.btnDownload.Text)
+                Assert.True(window.btnAnalyzeAgain.Enabled AndAlso window.btnSearchFTPAgain.Enabled AndAlso window.btnClearAllLists.Enabled)
+            End Using
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub StopLandsMidFileAfterAMessageBoxAndStartResumes()
+        Dim folder As String = NewWorkFolder("getmovies|avi:", "biggerthan|1000", "mysqlmovietable|movies")
+        NewTable("movies")
+        Dim site As String = NewFtpFolder()
+        Dim size As Integer = 40000000
+        File.WriteAllBytes(Path.Combine(FtpRoot, site, "big.avi"), Enumerable.Repeat(CByte(9), size).ToArray())
+        Directory.CreateDirectory(Path.Combine(folder, "FileLists", "stopper"))
+        File.WriteAllLines(Path.Combine(folder, "FileLists", "stopper", "DownloadList.txt"), New String() {size & "|On queue|big.avi|/" & site & "|"})
+        File.WriteAllText(Path.Combine(folder, "FileLists", "stopper", "FTPList.txt"), "")
+        Dim local As String = Path.Combine(folder, "Movies", "stopper", site, "big.avi")
+
+        Using main As New FTPHoover.frmMain
+            main.Show()
+            SaveTrader(main, "stopper")
+            main.btnStartDownload.PerformClick()
+            Using window As FTPHoover.frmStatus = OpenForm(Of FTPHoover.frmStatus)()
+                Dim seen As New List(Of String)
+                Using answer As Timer = AnswerDialogs("Cancel", seen)
+                    window.btnClearAllLists.PerformClick()
+                End Using
+                Assert.Equal(1, window.lvwStatus.Items.Count)
+
+                ' Stop is clicked through the message queue, as a user's click arrives
+                Dim stopper As New Timer With {.Interval = 20}
+                AddHandler stopper.Tick, Sub()
+                                             If File.Exists(local) AndAlso New FileInfo(local).Length > 0 Then
+                                                 stopper.Stop()
+                                                 window.btnDownload.PerformClick()
+                                             End If
+                                         End Sub
+                window.btnDownload.PerformClick()
+                stopper.Start()
+                WaitFor(Function() Not window.DownloadActive AndAlso window.btnDownload.Text = "Start download")
+                Assert.Equal("On queue", window.lvwStatus.Items(0).SubItems(1).Text)
+                Assert.InRange(New FileInfo(local).Length, 1L, size - 1L)
+
+                window.btnDownload.PerformClick()
+                WaitFor(Function() Not window.DownloadActive)
+                Assert.Equal("File downloaded", window.lvwStatus.Items(0).SubItems(1).Text)
+                Assert.Equal(size, New FileInfo(local).Length)
+            End Using
         End Using
     End Sub
 

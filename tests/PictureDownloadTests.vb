@@ -67,25 +67,27 @@ Public Class PictureDownloadTests
     End Sub
 
     <Fact>
-    Public Sub FailedLoginIsRetriedThenTheAccountDisabled()
-        Dim folder As String = NewWorkFolder()
-        Dim usersIni As String = Path.Combine(folder, "Users.ini")
+    Public Sub ClosedPortIsRetriedThenTheAccountDisabled()
+        Dim folder As String = NewWorkFolder("getpictures|jpg:", "mysqlpicturetable|pictures", "partnerretries|2", "partnerinterval|0", _
+            "ftpban|yes", "ftpserver|BPFTP", "ftpdirectory|" & Path.GetTempPath())
+        NewTable("pictures")
+        Dim usersIni As String = Path.Combine(Path.GetTempPath(), "Users.ini")
         File.WriteAllLines(usersIni, New String() {"[other]", "Enabled=1", "[partner]", "Enabled=1"})
-        Using window As New FTPHoover.frmPictureStatus
-            window.FTPServer = "127.0.0.1"
-            window.FTPServerPort = FtpPort
-            window.FTPUsername = "hoover"
-            window.FTPPassword = "wrong"
-            window.FTPServerName = "partner"
-            window.serverType = "BPFTP"
-            window.htOptions("partnerretries") = "2"
-            window.htOptions("partnerinterval") = "0"
-            window.htOptions("ftpban") = "yes"
-            window.htOptions("ftpdirectory") = folder
-            window.Show()
-            window.LoginLoop()
-            Assert.Equal("Failed to login. Disabled user account partner", window.sbStatus.Panels(0).Text)
-            Assert.Equal(2, window.lvwUpdateLog.Items.Cast(Of ListViewItem)().Count(Function(i) i.Text.EndsWith(" to login to 127.0.0.1 failed")))
+        Directory.CreateDirectory(Path.Combine(folder, "FileLists", "partner"))
+        File.WriteAllLines(Path.Combine(folder, "FileLists", "partner", "DownloadPicturesList.txt"), New String() {"100|On queue|a.jpg|/x|"})
+        File.WriteAllText(Path.Combine(folder, "FileLists", "partner", "FTPPicturesList.txt"), "")
+        Using main As New FTPHoover.frmMain
+            main.Show()
+            SaveTrader(main, "partner")
+            main.tbxPort.Text = "1"
+            main.btnFTPSave.PerformClick()
+            main.btnDownloadPictures.PerformClick()
+            Using window As FTPHoover.frmPictureStatus = OpenForm(Of FTPHoover.frmPictureStatus)()
+                window.btnDownload.PerformClick()
+                WaitFor(Function() window.sbStatus.Panels(0).Text = "Failed to login. Disabled user account partner")
+                Assert.Equal(2, window.lvwUpdateLog.Items.Cast(Of ListViewItem)().Count(Function(i) i.Text.EndsWith(" to login to 127.0.0.1 failed")))
+                Assert.Equal("On queue", window.lvwStatus.Items(0).SubItems(1).Text)
+            End Using
         End Using
         Assert.Equal(New String() {"[other]", "Enabled=1", "[partner]", "Enabled=0", "Enabled=1"}, File.ReadAllLines(usersIni))
     End Sub
