@@ -8,7 +8,14 @@ Module modScaleForm
     Public Sub ScaleForm(ByVal window As Form)
         Dim fontSize As SizeF = Form.GetAutoScaleSize(window.Font)
         window.AutoScale = False
-        window.Scale(fontSize.Width / window.AutoScaleBaseSize.Width, fontSize.Height / window.AutoScaleBaseSize.Height)
+        window.Scale(Factor(fontSize.Width, window.AutoScaleBaseSize.Width), Factor(fontSize.Height, window.AutoScaleBaseSize.Height))
     End Sub
+
+    ' As Mono reckons it: 0.08 more where the font differs from the designed one, so that its
+    ' wider text still fits.
+    Private Function Factor(ByVal size As Single, ByVal baseSize As Integer) As Single
+        If size = baseSize Then Return 1
+        Return size / baseSize + 0.08F
+    End Function
 
 End Module
