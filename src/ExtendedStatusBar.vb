@@ -36,4 +36,10 @@ Public Class ExtendedStatusBar
         PlaceProgressBar()
     End Sub
 
+    ' Mono gives a spring panel its width on Resize, after Layout.
+    Protected Overrides Sub OnResize(ByVal e As EventArgs)
+        MyBase.OnResize(e)
+        PlaceProgressBar()
+    End Sub
+
 End Class

@@ -628,10 +628,10 @@ Public Class frmNewList
         'start the processing
         ContinueProcessing = True
 
-        ' The whole run happens on a new thread so the form keeps handling clicks. Cancel clears
-        ' ContinueProcessing, and each stage checks it between files.
-        Dim rtTest As New Thread(AddressOf createWCFMoviesList)
-        rtTest.Start()
+        ' The run is queued on the form's thread, as Mono's X11 driver hangs when another thread
+        ' scrolls a list view. Each stage pumps the message queue between files, so Cancel, which
+        ' clears ContinueProcessing, and Scroll log act during the run.
+        BeginInvoke(New MethodInvoker(AddressOf createWCFMoviesList))
 
     End Sub
 
@@ -670,8 +670,6 @@ Public Class frmNewList
         If ContinueProcessing Then
             UpdateDatabase()
         End If
-
-        'the threads ends by itself
 
     End Sub
 
@@ -735,6 +733,7 @@ Public Class frmNewList
                 If ContinueProcessing = False Then
                     Exit For
                 End If
+                Application.DoEvents()
 
                 ' The array grows in blocks when the index reaches its length. For example, at
                 ' index 0 with an empty array, ReDim to 1000 gives 1001 slots.
@@ -823,6 +822,7 @@ Public Class frmNewList
             If ContinueProcessing = False Then
                 Exit For
             End If
+            Application.DoEvents()
 
             If arrFile.Length < (arrFileIndex + 1) Then
                 ReDim Preserve arrFile(arrFileIndex + 1000)
@@ -919,6 +919,7 @@ Public Class frmNewList
 
             sbNewList.progressBar.PerformStep()
             sbNewList.progressBar.Update()
+            Application.DoEvents()
 
             'discover the names
             nameSplit = arrFile(arrFileIndex).Split(fieldDelimiter)
@@ -993,6 +994,7 @@ Public Class frmNewList
 
             sbNewList.progressBar.PerformStep()
             sbNewList.progressBar.Update()
+            Application.DoEvents()
 
             'discover the names and insert the values into the database
             nameSplit = arrFile(arrFileIndex).Split(fieldDelimiter)

@@ -37,18 +37,37 @@ Public Class CollectionTests
         File.WriteAllBytes(Path.Combine(movies, "sub", "three.avi"), New Byte(9) {})
         File.WriteAllText(Path.Combine(movies, "notes.txt"), "x")
         File.WriteAllText(Path.Combine(movies, "sub", "cover.jpg"), "x")
+        For i As Integer = 1 To 2000
+            File.WriteAllText(Path.Combine(movies, "sub", "many" & i & ".avi"), "x")
+        Next
+        Dim rows As Func(Of Long) = Function() CLng(Sql("SELECT COUNT(*) FROM hoovertest.collection"))
         Using main As New FTPHoover.frmMain
             Using builder As FTPHoover.frmNewList = OpenBuilder(main, 0)
                 SelectFolder(builder, movies)
                 builder.btnSelectRecursive.PerformClick()
                 Assert.Equal(1, builder.lvwDirectories.Items.Count)
                 builder.btnCreateList.PerformClick()
-                WaitFor(Function() builder.sbNewList.Panels(0).Text = "Database update done. See statistics in log")
+                WaitFor(Function() builder.sbNewList.Panels(0).Text = "Database update done. See statistics in log", 300)
+                Assert.Equal(2003L, rows())
+
+                ' A second run in the same window, and a third that Cancel ends early
+                builder.btnCreateList.PerformClick()
+                WaitFor(Function() rows() = 4006L AndAlso builder.sbNewList.Panels(0).Text = "Database update done. See statistics in log", 300)
+                Dim canceller As New Timer With {.Interval = 50}
+                AddHandler canceller.Tick, Sub()
+                                               If builder.sbNewList.Panels(0).Text.EndsWith("Updating database") Then
+                                                   canceller.Stop()
+                                                   builder.btnCancel.PerformClick()
+                                               End If
+                                           End Sub
+                builder.btnCreateList.PerformClick()
+                canceller.Start()
+                WaitFor(Function() Not canceller.Enabled AndAlso builder.sbNewList.Panels(0).Text = "Database update done. See statistics in log", 300)
+                Assert.InRange(rows(), 4006L, 6008L)
             End Using
         End Using
-        Assert.Equal(3L, CLng(Sql("SELECT COUNT(*) FROM hoovertest.collection")))
-        Assert.Equal(StoredMD5(Path.Combine(movies, "one.avi")), CStr(Sql("SELECT fileMD5 FROM hoovertest.collection WHERE filename = 'one.avi'")))
-        Assert.Equal(Path.Combine(movies, "sub"), CStr(Sql("SELECT filepath FROM hoovertest.collection WHERE filename = 'three.avi'")))
+        Assert.Equal(StoredMD5(Path.Combine(movies, "one.avi")), CStr(Sql("SELECT fileMD5 FROM hoovertest.collection WHERE filename = 'one.avi' LIMIT 1")))
+        Assert.Equal(Path.Combine(movies, "sub"), CStr(Sql("SELECT filepath FROM hoovertest.collection WHERE filename = 'three.avi' LIMIT 1")))
     End Sub
 
     <Fact>
@@ -60,6 +79,8 @@ Public Class CollectionTests
         Using answer As Timer = AnswerDialogs("OK", seen)
             Using main As New FTPHoover.frmMain
                 Using builder As FTPHoover.frmNewList = OpenBuilder(main, 0)
+                    ' The progress bar fills its spring panel
+                    Assert.InRange(builder.sbNewList.progressBar.Width, builder.sbNewList.Panels(1).Width - 8, builder.sbNewList.Panels(1).Width)
                     SelectFolder(builder, Path.Combine(folder, "a"))
                     builder.btnSelectRecursive.PerformClick()
                     SelectFolder(builder, Path.Combine(folder, "a", "b"))

@@ -11,7 +11,7 @@ db=/tmp/hoover-db
 rm -rf "$db" "$HOOVER_FTP_ROOT" && mkdir -p "$db" "$HOOVER_FTP_ROOT"
 mariadb-install-db --no-defaults --user=root --datadir="$db/data" >"$db/install.log" 2>&1 || { cat "$db/install.log"; exit 1; }
 mariadbd --no-defaults --user=root --datadir="$db/data" --socket="$db/sock" --pid-file="$db/pid" \
-  --port="$HOOVER_DB_PORT" --bind-address=127.0.0.1 --skip-log-error >"$db/server.log" 2>&1 &
+  --port="$HOOVER_DB_PORT" --bind-address=127.0.0.1 --skip-log-error --innodb-flush-log-at-trx-commit=0 >"$db/server.log" 2>&1 &
 dbpid=$!
 /usr/bin/python3 -m pyftpdlib -i 127.0.0.1 -p "$HOOVER_FTP_PORT" -d "$HOOVER_FTP_ROOT" -u hoover -P hoover -w >/tmp/hoover-ftp.log 2>&1 &
 ftppid=$!
