@@ -53,15 +53,8 @@ Public Class CollectionTests
                 ' A second run in the same window, and a third that Cancel ends early
                 builder.btnCreateList.PerformClick()
                 WaitFor(Function() rows() = 4006L AndAlso builder.sbNewList.Panels(0).Text = "Database update done. See statistics in log", 300)
-                Dim canceller As New Timer With {.Interval = 50}
-                AddHandler canceller.Tick, Sub()
-                                               If builder.sbNewList.Panels(0).Text.EndsWith("Updating database") Then
-                                                   canceller.Stop()
-                                                   builder.btnCancel.PerformClick()
-                                               End If
-                                           End Sub
+                Dim canceller As Timer = ClickWhen(builder.btnCancel, Function() builder.sbNewList.Panels(0).Text.EndsWith("Updating database"))
                 builder.btnCreateList.PerformClick()
-                canceller.Start()
                 WaitFor(Function() Not canceller.Enabled AndAlso builder.sbNewList.Panels(0).Text = "Database update done. See statistics in log", 300)
                 Assert.InRange(rows(), 4006L, 6008L)
             End Using

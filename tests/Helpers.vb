@@ -88,6 +88,22 @@ Public Module Helpers
         Return answer
     End Function
 
+    ''' <summary>
+    ''' Clicks the button once the condition holds, through the message queue as a user's click
+    ''' arrives; the returned timer stops then.
+    ''' </summary>
+    Public Function ClickWhen(ByVal button As Button, ByVal condition As Func(Of Boolean)) As Timer
+        Dim clicker As New Timer With {.Interval = 20}
+        AddHandler clicker.Tick, Sub()
+                                     If condition() Then
+                                         clicker.Stop()
+                                         button.PerformClick()
+                                     End If
+                                 End Sub
+        clicker.Start()
+        Return clicker
+    End Function
+
     Private Function AllControls(ByVal parent As Control) As List(Of Control)
         Dim result As New List(Of Control)
         For Each child As Control In parent.Controls

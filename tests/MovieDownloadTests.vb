@@ -74,16 +74,8 @@ Public Class MovieDownloadTests
                 End Using
                 Assert.Equal(1, window.lvwStatus.Items.Count)
 
-                ' Stop is clicked through the message queue, as a user's click arrives
-                Dim stopper As New Timer With {.Interval = 20}
-                AddHandler stopper.Tick, Sub()
-                                             If File.Exists(local) AndAlso New FileInfo(local).Length > 0 Then
-                                                 stopper.Stop()
-                                                 window.btnDownload.PerformClick()
-                                             End If
-                                         End Sub
+                ClickWhen(window.btnDownload, Function() File.Exists(local) AndAlso New FileInfo(local).Length > 0)
                 window.btnDownload.PerformClick()
-                stopper.Start()
                 WaitFor(Function() Not window.DownloadActive AndAlso window.btnDownload.Text = "Start download")
                 Assert.Equal("On queue", window.lvwStatus.Items(0).SubItems(1).Text)
                 Assert.InRange(New FileInfo(local).Length, 1L, size - 1L)
