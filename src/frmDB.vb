@@ -40,9 +40,8 @@ Public Class frmDB
         ScaleForm(Me)
         'Add any initialization after the InitializeComponent() call
         InitializeExtendedStatusBar()
-        ' GetCollectionCount, EraseSpecial and CopySpecial run on worker threads and read and
-        ' write controls directly. This switch stops Windows Forms from throwing
-        ' InvalidOperationException on those cross-thread accesses when a debugger is attached.
+        ' GetCollectionCount, EraseSpecial and CopySpecial are queued onto the form's thread with
+        ' BeginInvoke, so they use the controls and the connection fields from that thread only.
         Control.CheckForIllegalCrossThreadCalls = False
         Dim toolTip1 As New ToolTip
         toolTip1.InitialDelay = 500
@@ -163,6 +162,7 @@ Public Class frmDB
                 DoExecuteNonQuery()
                 If Not DBCommandSuccessful Then
                     sbDB.Panels(0).Text = "Failed to delete records from table " & tbxTable.Text
+                    CloseConnection()
                     Exit Sub
                 End If
                 ' comment: then re-create the table
@@ -189,6 +189,7 @@ Public Class frmDB
         Else
             sbDB.Panels(0).Text = "No records deleted"
         End If
+        CloseConnection()
     End Sub
 
     Private Sub btnDeleteTable_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnDeleteTable.Click
@@ -222,6 +223,7 @@ Public Class frmDB
         Else
             sbDB.Panels(0).Text = "No table deleted"
         End If
+        CloseConnection()
         SetControlsAvailability()
     End Sub
 
@@ -235,13 +237,12 @@ Public Class frmDB
             sbDB.Panels(0).Text = "Connect to MySQL server failed"
             Exit Sub
         End If
-        ' Tells GetCollectionCount to print the result. The worker resets the flag after printing.
+        ' Tells GetCollectionCount to print the result. The job resets the flag after printing.
         Me.CountButtonPressed = True
-        ' The worker uses the connection that was just opened on this thread through myConnection
-        ' and closes it itself, so the open must happen before Start. Starting another worker
-        ' before this one finishes would share the same myConnection, myCommand and result fields.
-        Dim cntThread As New System.Threading.Thread(New System.Threading.ThreadStart(AddressOf GetCollectionCount))
-        cntThread.Start()
+        ' The queued job uses the connection that was just opened through myConnection and closes
+        ' it itself. It runs on the form's thread, so no other button can change myConnection,
+        ' myCommand or result meanwhile.
+        BeginInvoke(New MethodInvoker(AddressOf GetCollectionCount))
         sbDB.Panels(0).Text = "Counting records. Wait"
         Exit Sub
     End Sub
@@ -463,10 +464,10 @@ Public Class frmDB
             ' comment: add error message to listbox
             exceptionType = "MySqlException"
             ExceptionToListView(exceptionType, ex)
-            ' DatabaseUndefined is set only when the MySQL message contains "Unknown database"
-            ' after its first character. The online check uses this flag to offer creating the
-            ' database instead of reporting a plain failure.
-            If ex.Message.LastIndexOf("Unknown database") > 0 Then
+            ' DatabaseUndefined is set when the MySQL message contains "Unknown database". The
+            ' online check uses this flag to offer creating the database instead of reporting a
+            ' plain failure.
+            If ex.Message.LastIndexOf("Unknown database") >= 0 Then
                 DatabaseUndefined = True
             End If
         Catch exn As System.Net.Sockets.SocketException
@@ -703,6 +704,9 @@ Public Class frmDB
             exceptionType = "Exception"
             ExceptionToListView(exceptionType, exx)
             DBCommandSuccessful = False
+        Finally
+            ' A command that throws leaves no reader or connection open either.
+            CloseConnection()
         End Try
     End Sub
 
@@ -942,8 +946,7 @@ Public Class frmDB
             Exit Sub
         End If
         sbDB.Panels(0).Text = "Processing erase. Wait"
-        Dim copyThread As New System.Threading.Thread(New System.Threading.ThreadStart(AddressOf EraseSpecial))
-        copyThread.Start()
+        BeginInvoke(New MethodInvoker(AddressOf EraseSpecial))
     End Sub
 
     Private Sub EraseSpecial()
@@ -1009,14 +1012,13 @@ Public Class frmDB
             Exit Sub
         End If
         sbDB.Panels(0).Text = "Processing copy. Wait"
-        Dim copyThread As New System.Threading.Thread(New System.Threading.ThreadStart(AddressOf CopySpecial))
-        copyThread.Start()
+        BeginInvoke(New MethodInvoker(AddressOf CopySpecial))
     End Sub
 
     Private Sub CopySpecial()
         '   comment: store active form fields in form variables
         collectionTableName = tbxTable.Text
-        ' The table names are read once when the thread starts. Later edits in the text boxes do
+        ' The table names are read once when the job starts. Later edits in the text boxes do
         ' not change the running statement.
         Dim toTable As String = tbxToTable.Text
         ' comment: copy all records that has no filepath to specified table
@@ -1185,7 +1187,7 @@ Public Class frmDB
     End Sub
 
     ''' <summary>
-    ''' The comparison ignores case because both names are lowercased. The method returns at the
+    ''' The comparison ignores case because both names are lowercased. The search stops at the
     ''' first matching name.
     ''' </summary>
     Private Sub CheckIfDatabaseExists()
@@ -1206,10 +1208,11 @@ Public Class frmDB
                     foundDatabase = foundDatabase.ToLower
                     If foundDatabase = stringToSearchFor Then
                         DatabaseExists = True
-                        Exit Sub
+                        Exit While
                     End If
                 End While
                 myReader.Close()
+                myConnection.Close()
             End If
         Catch ex As MySqlException
             exceptionType = "MySqlException"
@@ -1247,10 +1250,11 @@ Public Class frmDB
                     foundTable = foundTable.ToLower
                     If foundTable = stringToSearchFor Then
                         TableExists = True
-                        Exit Sub
+                        Exit While
                     End If
                 End While
                 myReader.Close()
+                myConnection.Close()
             End If
         Catch ex As MySqlException
             exceptionType = "MySqlException"

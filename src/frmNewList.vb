@@ -302,7 +302,7 @@ Public Class frmNewList
 
                 ' GetDriveType codes: 0 unknown, 1 no root, 2 removable, 3 fixed, 4 remote, 5
                 ' CD-ROM, 6 RAM disk. Each code picks an icon.
-                dType = GetDriveType(tempNode.Text)
+                dType = GetDriveType(Environment.GetLogicalDrives()(i))
                 Select Case dType
                     Case 0, 1
                         'unKnown or NoRoot
@@ -451,8 +451,8 @@ Public Class frmNewList
         evalString = evalString.TrimStart("\").Replace("/\", "/")
         For Each lvwDirItem In Me.lvwDirectories.Items
             ' Items are stored padded with spaces, so each comparison trims the end to get the
-            ' path back.
-            shouldBeFound = lvwDirItem.Text.trimend
+            ' path back. A drive is stored as "C:\" but picked as "C:", so its "\" goes too.
+            shouldBeFound = lvwDirItem.Text.trimend.TrimEnd("\")
             If shouldBeFound = evalString Then
                 Dim theCaption As String = "User action"
                 Dim theMessage As String = "Directory already selected"
@@ -468,15 +468,15 @@ Public Class frmNewList
         Dim shouldBeSplitted() As String = Nothing
 
         ' Paths are split on both "/" and "\" into segments, so "C:\Photos\2" becomes
-        ' {"C:","Photos","2"}.
-        shouldBeSplitted = evalString.Split(myDelimiter)
+        ' {"C:","Photos","2"}. A trailing delimiter, as a root "C:\" or "/" has, is trimmed first.
+        shouldBeSplitted = evalString.TrimEnd(myDelimiter).Split(myDelimiter)
         Dim isMember As Boolean
         Dim shouldBeSplitted2() As String
         Dim at As Integer
         For Each lvwDirItem In Me.lvwDirectories.Items
             isMember = True
             shouldBeChecked = lvwDirItem.Text.trimend
-            shouldBeSplitted2 = shouldBeChecked.Split(myDelimiter)
+            shouldBeSplitted2 = shouldBeChecked.TrimEnd(myDelimiter).Split(myDelimiter)
 
             ' A single pick is refused only when it lies under an existing recursive pick: the new
             ' path has more segments and the existing item has image 1. A single pick above
@@ -533,7 +533,7 @@ Public Class frmNewList
         evalString = evalString.TrimStart("\").Replace("/\", "/")
 
         For Each lvwDirItem In Me.lvwDirectories.Items
-            shouldBeFound = lvwDirItem.Text.trimend
+            shouldBeFound = lvwDirItem.Text.trimend.TrimEnd("\")
             If shouldBeFound = evalString Then
                 Dim theCaption As String = "User action"
                 Dim theMessage As String = "Directory already selected"
@@ -544,7 +544,7 @@ Public Class frmNewList
 
         Dim shouldBeSplitted() As String = Nothing
 
-        shouldBeSplitted = evalString.Split(myDelimiter)
+        shouldBeSplitted = evalString.TrimEnd(myDelimiter).Split(myDelimiter)
         Dim isMember As Boolean
         Dim shouldBeSplitted2() As String
         Dim at As Integer
@@ -552,7 +552,7 @@ Public Class frmNewList
         For Each lvwDirItem In Me.lvwDirectories.Items
             isMember = True
             shouldBeChecked = lvwDirItem.Text.trimend
-            shouldBeSplitted2 = shouldBeChecked.Split(myDelimiter)
+            shouldBeSplitted2 = shouldBeChecked.TrimEnd(myDelimiter).Split(myDelimiter)
             ' For a recursive pick only the shorter segment count is compared. The new folder is
             ' refused when either path is a prefix of the other, whether the existing entry is
             ' single or recursive. "C:\Photos" against an existing "C:\Photos\Trip" shares two
@@ -670,6 +670,8 @@ Public Class frmNewList
         If ContinueProcessing Then
             UpdateDatabase()
         End If
+        ' A run cancelled before UpdateDatabase still closes the connection of the first check.
+        CloseConnection()
 
     End Sub
 
@@ -809,7 +811,13 @@ Public Class frmNewList
         Dim subDirs() As DirectoryInfo
 
         'variables for file handling:
-        Dim FilesInArray As FileInfo() = dirInfo.GetFiles()
+        Dim FilesInArray As FileInfo()
+        Try
+            FilesInArray = dirInfo.GetFiles()
+        Catch exDirOpen As Exception
+            ' A folder that can't be read, such as a protected system folder, is left out.
+            Exit Function
+        End Try
         Dim lvwFileInfo As FileInfo
         Dim fs As FileStream
         Dim fileOK As Boolean
@@ -925,31 +933,43 @@ Public Class frmNewList
             nameSplit = arrFile(arrFileIndex).Split(fieldDelimiter)
             Dim temptest As String = nameSplit(3) & "\" & nameSplit(0)
 
-            Dim fileLoad As New FileStream(temptest, FileMode.Open, FileAccess.Read)
-            'find checksums for the files
-            'split the hash making - the first block is calculated for all files
-            If fileLoad.Length > lengthToCheck Then
-                ReDim bytearrayinput(lengthToCheck)
-                debugTotalSizeOfAllMD5hashes = debugTotalSizeOfAllMD5hashes + lengthToCheck
-            Else
-                ReDim bytearrayinput(fileLoad.Length - 1)
-                debugTotalSizeOfAllMD5hashes = debugTotalSizeOfAllMD5hashes + fileLoad.Length - 1
-            End If
+            Dim fileLoad As FileStream = Nothing
+            Try
+                fileLoad = New FileStream(temptest, FileMode.Open, FileAccess.Read)
+                'find checksums for the files
+                'split the hash making - the first block is calculated for all files
+                If fileLoad.Length > lengthToCheck Then
+                    ReDim bytearrayinput(lengthToCheck)
+                    debugTotalSizeOfAllMD5hashes = debugTotalSizeOfAllMD5hashes + lengthToCheck
+                Else
+                    ReDim bytearrayinput(fileLoad.Length - 1)
+                    debugTotalSizeOfAllMD5hashes = debugTotalSizeOfAllMD5hashes + fileLoad.Length - 1
+                End If
 
 
-            'read all the bytes needed - in the smallest of cases this is the whole file
-            fileLoad.Read(bytearrayinput, 0, bytearrayinput.Length)
+                'read all the bytes needed - in the smallest of cases this is the whole file
+                fileLoad.Read(bytearrayinput, 0, bytearrayinput.Length)
 
-            'close the stream(s)
-            fileLoad.Close()
+                'close the stream(s)
+                fileLoad.Close()
 
-            MD5hash = md5.ComputeHash(bytearrayinput)
-            ' MD5 gives 16 bytes, so the Base64 text is always 24 characters ending in "==".
-            MD5hashString = Convert.ToBase64String(MD5hash)
+                MD5hash = md5.ComputeHash(bytearrayinput)
+                ' MD5 gives 16 bytes, so the Base64 text is always 24 characters ending in "==".
+                MD5hashString = Convert.ToBase64String(MD5hash)
 
-            'get rid of MS odd problem with MD5 and the character w
-            MD5hashString = MD5hashString.Replace("w"c, "V"c)
-            MD5hashString = MD5hashString.Replace("W"c, "V"c)
+                'get rid of MS odd problem with MD5 and the character w
+                MD5hashString = MD5hashString.Replace("w"c, "V"c)
+                MD5hashString = MD5hashString.Replace("W"c, "V"c)
+            Catch exHash As Exception
+                ' A file gone or locked since it was counted keeps its row, without a checksum.
+                If fileLoad IsNot Nothing Then fileLoad.Close()
+                MD5hashString = ""
+                myListViewItem = Me.lvwUpdateLog.Items.Add("Checksum of " & temptest & " failed")
+                myListViewItem.ForeColor = Color.Red
+                If ScrollList Then
+                    myListViewItem.EnsureVisible()
+                End If
+            End Try
 
             'save checksum to global array 
             arrFile(arrFileIndex) = arrFile(arrFileIndex) & fldDelim & MD5hashString

@@ -64,6 +64,43 @@ Public Class CollectionTests
     End Sub
 
     <Fact>
+    Public Sub UnreadableFoldersAndVanishedFilesDoNotStopARun()
+        Dim folder As String = NewWorkFolder("getmovies|avi:", "mysqlmovietable|vanished")
+        NewTable("vanished")
+        Dim movies As String = Path.Combine(folder, "movies")
+        Directory.CreateDirectory(movies)
+        For i As Integer = 1 To 1000
+            File.WriteAllText(Path.Combine(movies, "movie" & i & ".avi"), "x" & i)
+        Next
+        ' A folder that even root may not read
+        Diagnostics.Process.Start("ln", "-s /proc/1/map_files " & Path.Combine(movies, "locked")).WaitForExit()
+        Dim hashing As Func(Of Boolean) = Nothing
+        Using main As New FTPHoover.frmMain
+            Using builder As FTPHoover.frmNewList = OpenBuilder(main, 0)
+                hashing = Function() builder.sbNewList.Panels(0).Text.EndsWith("Calculating checksums.")
+                SelectFolder(builder, movies)
+                builder.btnSelectRecursive.PerformClick()
+
+                ' Cancel while checksums are made closes the connection of the first check
+                Using canceller As Timer = ClickWhen(builder.btnCancel, hashing)
+                    builder.btnCreateList.PerformClick()
+                    WaitFor(Function() Not canceller.Enabled AndAlso builder.myConnection Is Nothing)
+                End Using
+                Assert.Equal(0L, CLng(Sql("SELECT COUNT(*) FROM hoovertest.vanished")))
+
+                ' Files deleted while checksums are made keep their rows, without a checksum
+                Using remover As Timer = DoWhen(hashing, Sub() Array.ForEach(Directory.GetFiles(movies), AddressOf File.Delete))
+                    builder.btnCreateList.PerformClick()
+                    WaitFor(Function() builder.sbNewList.Panels(0).Text = "Database update done. See statistics in log", 120)
+                End Using
+                Assert.Equal(1000L, CLng(Sql("SELECT COUNT(*) FROM hoovertest.vanished")))
+                Assert.True(CLng(Sql("SELECT COUNT(*) FROM hoovertest.vanished WHERE fileMD5 = ''")) > 0)
+                Assert.Contains(builder.lvwUpdateLog.Items.Cast(Of ListViewItem)(), Function(item) item.Text.StartsWith("Checksum of ") AndAlso item.ForeColor = Drawing.Color.Red)
+            End Using
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub SelectButtonsRefuseOverlappingFolders()
         Dim folder As String = NewWorkFolder("getmovies|avi:", "mysqlmovietable|overlap")
         NewTable("overlap")
@@ -91,6 +128,20 @@ Public Class CollectionTests
                     Assert.Equal("Directory already selected", seen.Last())
                     builder.btnRemoveAll.PerformClick()
                     Assert.Equal(0, builder.lvwDirectories.Items.Count)
+
+                    ' The root keeps its "/" in the list, and still overlaps the folders below it
+                    SelectFolder(builder, "/")
+                    builder.btnSelectRecursive.PerformClick()
+                    SelectFolder(builder, Path.Combine(folder, "a"))
+                    builder.btnSelectOne.PerformClick()
+                    Assert.Equal(1, builder.lvwDirectories.Items.Count)
+                    builder.btnRemoveAll.PerformClick()
+                    SelectFolder(builder, "/")
+                    builder.btnSelectOne.PerformClick()
+                    SelectFolder(builder, Path.Combine(folder, "a"))
+                    builder.btnSelectRecursive.PerformClick()
+                    Assert.Equal(1, builder.lvwDirectories.Items.Count)
+                    Assert.Equal("Overlapping directories selected", seen.Last())
                 End Using
             End Using
         End Using

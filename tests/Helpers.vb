@@ -93,11 +93,19 @@ Public Module Helpers
     ''' arrives; the returned timer stops then.
     ''' </summary>
     Public Function ClickWhen(ByVal button As Button, ByVal condition As Func(Of Boolean)) As Timer
+        Return DoWhen(condition, AddressOf button.PerformClick)
+    End Function
+
+    ''' <summary>
+    ''' Runs the action once the condition holds, from the message queue; the returned timer stops
+    ''' then.
+    ''' </summary>
+    Public Function DoWhen(ByVal condition As Func(Of Boolean), ByVal action As Action) As Timer
         Dim clicker As New Timer With {.Interval = 20}
         AddHandler clicker.Tick, Sub()
                                      If condition() Then
                                          clicker.Stop()
-                                         button.PerformClick()
+                                         action()
                                      End If
                                  End Sub
         clicker.Start()
