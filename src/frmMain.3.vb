@@ -417,9 +417,11 @@ Partial Public Class frmMain
             counter = counter + 1
         Loop
 
-        ' Only noteString is rebuilt here. passiveConnection, useSSL and the avoid-folder strings
-        ' keep whatever was last assigned to them, and those values are written to the file as
-        ' well.
+        ' passiveConnection, useSSL and the avoid-folder strings are rebuilt from the fields too,
+        ' which show the site chosen now, not the one saved last.
+        passiveConnection = If(cbxFTPPassive.Checked, "yes", "no")
+        useSSL = If(cbxUseSSL.Checked, "yes", "no")
+        SaveFieldsTohtFTPSiteFTPLogin()
         SaveFieldsTohtFTPSite()
         SaveFTPSite()
     End Sub
@@ -465,8 +467,8 @@ Partial Public Class frmMain
                 Exit Sub
             End If
             portNo = CInt(tbxPort.Text)
-            ' Zero is rejected here. The rest of the value has already passed IsNumeric.
-            If portNo = 0 Then
+            ' Zero and below are rejected here. The rest of the value has already passed IsNumeric.
+            If portNo <= 0 Then
                 sbNewList.Panels(0).Text = "Enter value larger than 0 for port"
                 Exit Sub
             End If

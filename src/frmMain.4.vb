@@ -189,7 +189,7 @@ Partial Public Class frmMain
                         workField = workField.ToLower
                         If workField = stringToSearchFor Then
                             TableExists = True
-                            Exit Sub
+                            Exit While
                         End If
                     End While
 

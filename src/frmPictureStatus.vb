@@ -461,6 +461,8 @@ Public Class frmPictureStatus
         sbStatus.Panels.Item(0).Text = analyzeFoundCount.ToString & " new files found"
 
         If CancelDownloadRequested Then
+            ' Exit meanwhile closes the window here, as DownloadJob would have.
+            If ExitPressed Then Me.Dispose()
             Exit Sub
         End If
 
@@ -579,6 +581,7 @@ Public Class frmPictureStatus
                     ' A start folder on the avoid list ends the listing with an empty file, and
                     ' the completion sound still plays.
                     FTPListStreamWriter.Close()
+                    Ftp2Close()
                     If htOptions("sound") = "on" Then
                         If htOptions.ContainsKey("soundactioncompleted") Then
                             If htOptions("soundactioncompleted") <> "" Then
@@ -699,18 +702,20 @@ Public Class frmPictureStatus
     ''' <summary>
     ''' Lists one subdirectory or link target and recurses into its children. The server's current
     ''' directory is shared state. Each successful ChangeDir into a child must be matched by the
-    ''' ChangeDirUp at the end, so the caller's next relative ChangeDir resolves from the parent.
+    ''' change back at the end, so the caller's next relative ChangeDir resolves from the parent.
     ''' </summary>
     Public Function RecurseFileList(ByVal le As ListEntry)
         If CancelDownloadRequested Then
             Exit Function
         End If
+        Dim parentDirectory As String
         Try
+            parentDirectory = Ftp2.GetDirectory
             If le.Type = EntryType.Directory Then
-                nowEnteringDirectory = Ftp2.GetDirectory & "/" & le.Name
+                nowEnteringDirectory = parentDirectory & "/" & le.Name
             Else
                 ' A link is followed through its Destination rather than its own name.
-                nowEnteringDirectory = Ftp2.GetDirectory & "/" & le.Destination
+                nowEnteringDirectory = parentDirectory & "/" & le.Destination
             End If
         Catch
             Exit Function
@@ -746,6 +751,16 @@ Public Class frmPictureStatus
             Exit Function
         End Try
 
+        Try
+            ' A link to this folder or one above it would list the same folders again without end.
+            If le.Type = EntryType.Link AndAlso (parentDirectory.TrimEnd("/"c) & "/").StartsWith(Ftp2.GetDirectory.TrimEnd("/"c) & "/") Then
+                FTPSecureinvoke = Ftp2.Invoke(FtpCommand.ChangeDir, parentDirectory)
+                Exit Function
+            End If
+        Catch
+            Exit Function
+        End Try
+
         Dim temp As Listing
         Try
             temp = Ftp2.List("", True)
@@ -760,6 +775,7 @@ Public Class frmPictureStatus
             End If
             Try
                 sbStatus.Panels.Item(0).Text = ""
+                FTPSecureinvoke = Ftp2.Invoke(FtpCommand.ChangeDir, parentDirectory)
             Catch ex2 As Exception
             End Try
 
@@ -804,12 +820,13 @@ Public Class frmPictureStatus
 
         End If
 
-        ' Moves back to the parent so the caller can enter its next sibling.
+        ' Moves back to the parent so the caller can enter its next sibling. A link's destination
+        ' may be absolute or several levels deep, so its way back is the parent's path.
         Try
             If le.Type = EntryType.Directory Then
                 FTPSecureinvoke = Ftp2.Invoke(FtpCommand.ChangeDirUp, le.Name)
             Else
-                FTPSecureinvoke = Ftp2.Invoke(FtpCommand.ChangeDirUp, le.Destination)
+                FTPSecureinvoke = Ftp2.Invoke(FtpCommand.ChangeDir, parentDirectory)
             End If
             currentDirectory = Ftp2.GetDirectory
         Catch e3 As System.Net.ProtocolViolationException
@@ -859,6 +876,7 @@ Public Class frmPictureStatus
                 DownloadPicturesListStreamWriter = IO.File.AppendText(downloadpath)
             Catch e2 As Exception
                 sbStatus.Panels.Item(0).Text = "Couldn't open existing " & downloadpath & " for append. Error was " & e2.ToString
+                FTPListStreamReader.Close()
                 Exit Sub
             End Try
         Else
@@ -866,6 +884,7 @@ Public Class frmPictureStatus
                 DownloadPicturesListStreamWriter = New System.IO.StreamWriter(downloadpath)
             Catch e2 As Exception
                 sbStatus.Panels.Item(0).Text = "Couldn't open new " & downloadpath & " for write. Error was " & e2.ToString
+                FTPListStreamReader.Close()
                 Exit Sub
             End Try
         End If
@@ -1635,7 +1654,8 @@ Public Class frmPictureStatus
             'create image from filename, read through File so that Mono maps the "\" in the path
             Dim newImage As System.Drawing.Image = System.Drawing.Image.FromStream(New MemoryStream(File.ReadAllBytes(downloadlocalpath)))
             Try
-                'assign image to picturebox
+                'assign image to picturebox, freeing the one shown before
+                If Viewer1.Image IsNot Nothing Then Viewer1.Image.Dispose()
                 Viewer1.Image = newImage
                 Viewer1.ImageSizeMode = SizeMode.RatioStretch
             Catch e2 As Exception
@@ -1761,6 +1781,8 @@ Public Class frmPictureStatus
                             End Try
                         End If
                     Catch
+                        ' The duplicate could not be deleted, so it is kept and recorded with its path.
+                        foundCopy = False
                     End Try
                 Else
                     ' Checksum equals - pic in db was smaller than downloaded pic, so leave the downloaded bigger pic in place

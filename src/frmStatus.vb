@@ -452,6 +452,8 @@ Public Class frmStatus
         sbStatus.Panels.Item(0).Text = analyzeFoundCount.ToString & " new files found"
 
         If CancelDownloadRequested Then
+            ' Exit meanwhile closes the window here, as DownloadJob would have.
+            If ExitPressed Then Me.Dispose()
             Exit Sub
         End If
 
@@ -570,6 +572,7 @@ Public Class frmStatus
                     ' A start folder on the avoid list ends the listing with an empty file, and
                     ' the completion sound still plays.
                     FTPListStreamWriter.Close()
+                    Ftp2Close()
                     If htOptions("sound") = "on" Then
                         If htOptions.ContainsKey("soundactioncompleted") Then
                             If htOptions("soundactioncompleted") <> "" Then
@@ -690,18 +693,20 @@ Public Class frmStatus
     ''' <summary>
     ''' Lists one subdirectory or link target and recurses into its children. The server's current
     ''' directory is shared state. Each successful ChangeDir into a child must be matched by the
-    ''' ChangeDirUp at the end, so the caller's next relative ChangeDir resolves from the parent.
+    ''' change back at the end, so the caller's next relative ChangeDir resolves from the parent.
     ''' </summary>
     Public Function RecurseFileList(ByVal le As ListEntry)
         If CancelDownloadRequested Then
             Exit Function
         End If
+        Dim parentDirectory As String
         Try
+            parentDirectory = Ftp2.GetDirectory
             If le.Type = EntryType.Directory Then
-                nowEnteringDirectory = Ftp2.GetDirectory & "/" & le.Name
+                nowEnteringDirectory = parentDirectory & "/" & le.Name
             Else
                 ' A link is followed through its Destination rather than its own name.
-                nowEnteringDirectory = Ftp2.GetDirectory & "/" & le.Destination
+                nowEnteringDirectory = parentDirectory & "/" & le.Destination
             End If
         Catch
             Exit Function
@@ -737,6 +742,16 @@ Public Class frmStatus
             Exit Function
         End Try
 
+        Try
+            ' A link to this folder or one above it would list the same folders again without end.
+            If le.Type = EntryType.Link AndAlso (parentDirectory.TrimEnd("/"c) & "/").StartsWith(Ftp2.GetDirectory.TrimEnd("/"c) & "/") Then
+                FTPSecureinvoke = Ftp2.Invoke(FtpCommand.ChangeDir, parentDirectory)
+                Exit Function
+            End If
+        Catch
+            Exit Function
+        End Try
+
         Dim temp As Listing
         Try
             temp = Ftp2.List("", True)
@@ -751,6 +766,7 @@ Public Class frmStatus
             End If
             Try
                 sbStatus.Panels.Item(0).Text = ""
+                FTPSecureinvoke = Ftp2.Invoke(FtpCommand.ChangeDir, parentDirectory)
             Catch ex2 As Exception
             End Try
 
@@ -795,12 +811,13 @@ Public Class frmStatus
 
         End If
 
-        ' Moves back to the parent so the caller can enter its next sibling.
+        ' Moves back to the parent so the caller can enter its next sibling. A link's destination
+        ' may be absolute or several levels deep, so its way back is the parent's path.
         Try
             If le.Type = EntryType.Directory Then
                 FTPSecureinvoke = Ftp2.Invoke(FtpCommand.ChangeDirUp, le.Name)
             Else
-                FTPSecureinvoke = Ftp2.Invoke(FtpCommand.ChangeDirUp, le.Destination)
+                FTPSecureinvoke = Ftp2.Invoke(FtpCommand.ChangeDir, parentDirectory)
             End If
             currentDirectory = Ftp2.GetDirectory
         Catch e3 As System.Net.ProtocolViolationException
@@ -850,6 +867,7 @@ Public Class frmStatus
                 DownloadListStreamWriter = IO.File.AppendText(downloadpath)
             Catch e2 As Exception
                 sbStatus.Panels.Item(0).Text = "Couldn't open existing " & downloadpath & " for append. Error was " & e2.ToString
+                FTPListStreamReader.Close()
                 Exit Sub
             End Try
         Else
@@ -857,6 +875,7 @@ Public Class frmStatus
                 DownloadListStreamWriter = New System.IO.StreamWriter(downloadpath)
             Catch e2 As Exception
                 sbStatus.Panels.Item(0).Text = "Couldn't open new " & downloadpath & " for write. Error was " & e2.ToString
+                FTPListStreamReader.Close()
                 Exit Sub
             End Try
         End If
@@ -1628,6 +1647,8 @@ Public Class frmStatus
                             End Try
                         End If
                     Catch
+                        ' The duplicate could not be deleted, so it is kept and recorded with its path.
+                        foundCopy = False
                     End Try
                 Else
                     ' Checksum equals - pic in db was smaller than downloaded pic, so leave the downloaded bigger pic in place

@@ -33,6 +33,12 @@ Public Class PictureDownloadTests
         Using main As New FTPHoover.frmMain
             main.Show()
             SaveTrader(main, "pictures")
+            ' Another trader saved last, without passive mode; the note after the download must
+            ' keep the chosen trader's own setting
+            SaveTrader(main, "other")
+            main.cbxFTPPassive.Checked = False
+            main.btnFTPSave.PerformClick()
+            main.cboFTPName.SelectedIndex = main.cboFTPName.Items.IndexOf("pictures")
             main.tbxStartFolder.Text = "/" & site
             main.tbxAvoidPictureFolders.Lines = New String() {"skip"}
             main.btnDownloadPictures.PerformClick()
@@ -56,6 +62,7 @@ Public Class PictureDownloadTests
                 Assert.Equal(Path.Combine(local, site, "b"), CStr(Sql("SELECT filepath FROM hoovertest.pictures WHERE filename='two.jpg'")))
                 Assert.Equal("", CStr(Sql("SELECT filepath FROM hoovertest.pictures WHERE filename='copy.jpg'")))
                 Assert.Contains("3 pictures download at", main.tbxNote.Text)
+                Assert.Contains("passiveconnection|yes", File.ReadAllLines(Path.Combine(folder, "FileLists", "pictures", "FTPSite.txt")))
                 Assert.Equal("Download pictures", main.btnDownloadPictures.Text)
                 Assert.Equal(New String() {"[pictures]", "Enabled=0", "Password=x"}, File.ReadAllLines(usersIni))
 
@@ -63,6 +70,27 @@ Public Class PictureDownloadTests
                 WaitFor(Function() window.sbStatus.Panels(0).Text = "No new files to download found")
                 Assert.Equal(4, window.lvwStatus.Items.Count)
             End Using
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub ExitDuringTheFirstListingClosesTheWindow()
+        NewWorkFolder("getpictures|jpg:", "mysqlpicturetable|pictures")
+        NewTable("pictures")
+        Dim site As String = NewFtpFolder()
+        For i As Integer = 1 To 20
+            WritePicture(Path.Combine(FtpRoot, site, "f" & i, "p.jpg"), 8)
+        Next
+        Using main As New FTPHoover.frmMain
+            main.Show()
+            SaveTrader(main, "early")
+            main.tbxStartFolder.Text = "/" & site
+            Dim window As Func(Of FTPHoover.frmPictureStatus) = AddressOf OpenForm(Of FTPHoover.frmPictureStatus)
+            Using exiter As Timer = DoWhen(Function() window() IsNot Nothing, Sub() window().btnStatusExit.PerformClick())
+                main.btnDownloadPictures.PerformClick()
+                Assert.False(exiter.Enabled)
+            End Using
+            WaitFor(Function() window() Is Nothing)
         End Using
     End Sub
 
