@@ -791,6 +791,11 @@ Public Class frmPictureStatus
         Dim entry As ListEntry
         If temp.Format <> ListingFormat.Unknown Then
             For Each entry In temp
+                ' A Stop or Exit during a subfolder's listing ends this level too; Exit has closed
+                ' the listing file.
+                If CancelDownloadRequested Then
+                    Exit For
+                End If
                 If entry.Type = EntryType.File Then
                     fileSize = entry.Size
                     If entry.Size > 0 Then

@@ -75,18 +75,22 @@ Public Class PictureDownloadTests
 
     <Fact>
     Public Sub ExitDuringTheFirstListingClosesTheWindow()
-        NewWorkFolder("getpictures|jpg:", "mysqlpicturetable|pictures")
+        Dim folder As String = NewWorkFolder("getpictures|jpg:", "mysqlpicturetable|pictures")
         NewTable("pictures")
         Dim site As String = NewFtpFolder()
-        For i As Integer = 1 To 20
-            WritePicture(Path.Combine(FtpRoot, site, "f" & i, "p.jpg"), 8)
+        WritePicture(Path.Combine(FtpRoot, site, "a", "b", "p.jpg"), 8)
+        For i As Integer = 1 To 9
+            Directory.CreateDirectory(Path.Combine(FtpRoot, site, "a", "b", "q" & i))
         Next
+        WritePicture(Path.Combine(FtpRoot, site, "a", "c.jpg"), 9)
+        Dim listing As String = Path.Combine(folder, "FileLists", "early", "FTPPicturesList.txt")
         Using main As New FTPHoover.frmMain
             main.Show()
             SaveTrader(main, "early")
             main.tbxStartFolder.Text = "/" & site
             Dim window As Func(Of FTPHoover.frmPictureStatus) = AddressOf OpenForm(Of FTPHoover.frmPictureStatus)
-            Using exiter As Timer = DoWhen(Function() window() IsNot Nothing, Sub() window().btnStatusExit.PerformClick())
+            ' Exit comes while b's folders are listed, before the listing goes on with a's next entry
+            Using exiter As Timer = DoWhen(Function() File.Exists(listing) AndAlso New FileInfo(listing).Length > 0, Sub() window().btnStatusExit.PerformClick())
                 main.btnDownloadPictures.PerformClick()
                 Assert.False(exiter.Enabled)
             End Using
