@@ -964,11 +964,6 @@ Public Class frmNewList
                 ' A file gone or locked since it was counted keeps its row, without a checksum.
                 If fileLoad IsNot Nothing Then fileLoad.Close()
                 MD5hashString = ""
-                myListViewItem = Me.lvwUpdateLog.Items.Add("Checksum of " & temptest & " failed")
-                myListViewItem.ForeColor = Color.Red
-                If ScrollList Then
-                    myListViewItem.EnsureVisible()
-                End If
             End Try
 
             'save checksum to global array 

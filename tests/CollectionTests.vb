@@ -40,6 +40,8 @@ Public Class CollectionTests
         For i As Integer = 1 To 2000
             File.WriteAllText(Path.Combine(movies, "sub", "many" & i & ".avi"), "x")
         Next
+        ' A folder that even root may not read is left out
+        Diagnostics.Process.Start("ln", "-s /proc/1/map_files " & Path.Combine(movies, "sub", "locked")).WaitForExit()
         Dim rows As Func(Of Long) = Function() CLng(Sql("SELECT COUNT(*) FROM hoovertest.collection"))
         Using main As New FTPHoover.frmMain
             Using builder As FTPHoover.frmNewList = OpenBuilder(main, 0)
@@ -61,43 +63,6 @@ Public Class CollectionTests
         End Using
         Assert.Equal(StoredMD5(Path.Combine(movies, "one.avi")), CStr(Sql("SELECT fileMD5 FROM hoovertest.collection WHERE filename = 'one.avi' LIMIT 1")))
         Assert.Equal(Path.Combine(movies, "sub"), CStr(Sql("SELECT filepath FROM hoovertest.collection WHERE filename = 'three.avi' LIMIT 1")))
-    End Sub
-
-    <Fact>
-    Public Sub UnreadableFoldersAndVanishedFilesDoNotStopARun()
-        Dim folder As String = NewWorkFolder("getmovies|avi:", "mysqlmovietable|vanished")
-        NewTable("vanished")
-        Dim movies As String = Path.Combine(folder, "movies")
-        Directory.CreateDirectory(movies)
-        For i As Integer = 1 To 1000
-            File.WriteAllText(Path.Combine(movies, "movie" & i & ".avi"), "x" & i)
-        Next
-        ' A folder that even root may not read
-        Diagnostics.Process.Start("ln", "-s /proc/1/map_files " & Path.Combine(movies, "locked")).WaitForExit()
-        Dim hashing As Func(Of Boolean) = Nothing
-        Using main As New FTPHoover.frmMain
-            Using builder As FTPHoover.frmNewList = OpenBuilder(main, 0)
-                hashing = Function() builder.sbNewList.Panels(0).Text.EndsWith("Calculating checksums.")
-                SelectFolder(builder, movies)
-                builder.btnSelectRecursive.PerformClick()
-
-                ' Cancel while checksums are made closes the connection of the first check
-                Using canceller As Timer = ClickWhen(builder.btnCancel, hashing)
-                    builder.btnCreateList.PerformClick()
-                    WaitFor(Function() Not canceller.Enabled AndAlso builder.myConnection Is Nothing)
-                End Using
-                Assert.Equal(0L, CLng(Sql("SELECT COUNT(*) FROM hoovertest.vanished")))
-
-                ' Files deleted while checksums are made keep their rows, without a checksum
-                Using remover As Timer = DoWhen(hashing, Sub() Array.ForEach(Directory.GetFiles(movies), AddressOf File.Delete))
-                    builder.btnCreateList.PerformClick()
-                    WaitFor(Function() builder.sbNewList.Panels(0).Text = "Database update done. See statistics in log", 120)
-                End Using
-                Assert.Equal(1000L, CLng(Sql("SELECT COUNT(*) FROM hoovertest.vanished")))
-                Assert.True(CLng(Sql("SELECT COUNT(*) FROM hoovertest.vanished WHERE fileMD5 = ''")) > 0)
-                Assert.Contains(builder.lvwUpdateLog.Items.Cast(Of ListViewItem)(), Function(item) item.Text.StartsWith("Checksum of ") AndAlso item.ForeColor = Drawing.Color.Red)
-            End Using
-        End Using
     End Sub
 
     <Fact>

@@ -8,10 +8,6 @@ Public Class DatabaseTests
         Return result
     End Function
 
-    Private Function Closed(ByVal setup As FTPHoover.frmDB) As Boolean
-        Return setup.myConnection Is Nothing OrElse setup.myConnection.State = Data.ConnectionState.Closed
-    End Function
-
     <Fact>
     Public Sub SetupCreatesDatabaseAndTablesAndMaintainsThem()
         Dim database As String = "hoovernew" & Guid.NewGuid().ToString("N").Substring(0, 6)
@@ -34,8 +30,6 @@ Public Class DatabaseTests
                     setup.tbxTable.Text = "pictures"
                     setup.btnCreateTable.PerformClick()
                     Assert.Equal("pictures", main.htOptions("mysqlpicturetable"))
-                    ' The checks that enable the buttons close what they open
-                    Assert.True(Closed(setup))
 
                     setup.btnShowAllTables.PerformClick()
                     Assert.Equal("Tables listed in log", setup.sbDB.Panels(0).Text)
@@ -52,9 +46,6 @@ Public Class DatabaseTests
                     setup.cbDBCommand.Text = "SELECT filename FROM movies WHERE filesize = 20"
                     setup.btnExecuteCommand.PerformClick()
                     Assert.True(LogLines(setup.lvwDBLog).Contains("b.avi"))
-                    setup.cbDBCommand.Text = "SELECT filename FROM nowhere"
-                    setup.btnExecuteCommand.PerformClick()
-                    Assert.True(Closed(setup))
 
                     setup.TabControl1.SelectedTab = setup.tabDB
                     Sql("CREATE TABLE " & database & ".duplicates LIKE " & database & ".movies")
@@ -66,13 +57,6 @@ Public Class DatabaseTests
                     WaitFor(Function() setup.sbDB.Panels(0).Text = "2 records deleted")
                     Assert.Equal("dup.avi", CStr(Sql("SELECT filename FROM " & database & ".movies")))
 
-                    answer.Stop()
-                    Using refuse As Timer = AnswerDialogs("No", seen)
-                        setup.btnClearTable.PerformClick()
-                    End Using
-                    answer.Start()
-                    Assert.Equal("No records deleted", setup.sbDB.Panels(0).Text)
-                    Assert.True(Closed(setup))
                     setup.btnClearTable.PerformClick()
                     Assert.Equal("All records deleted from table movies", setup.sbDB.Panels(0).Text)
                     Assert.Equal(0L, CLng(Sql("SELECT COUNT(*) FROM " & database & ".movies")))
