@@ -40,7 +40,7 @@ Partial Public Class frmMain
 
         If tbxPictureMaxSize.Text = "" Then
             ' Same fallback for the picture limit, using 10000000.
-            tbxPictureMaxSize.Text = CStr(10000000)
+            tbxPictureMaxSize.Text = "10000000"
         Else
             If Not IsNumeric(tbxPictureMaxSize.Text) Then
                 sbNewList.Panels(0).Text = "Enter numeric value for maximum picture size"
@@ -654,7 +654,7 @@ Partial Public Class frmMain
     ''' </summary>
     Private Sub playSoundClip()
         'Play the sound clip in variable "soundclip"
-        If Not modPlaySound.LoadMP3((soundClip)) Then
+        If Not modPlaySound.LoadMP3(soundClip) Then
         Else
             modPlaySound.PlayMP3()
         End If
@@ -665,7 +665,7 @@ Partial Public Class frmMain
         'Set the clip to play when a picture has been downloaded
         OpenFileDialog1.Filter = "Sound files (*.mp3;*wav)|*.mp3;*wav"
         OpenFileDialog1.Title = "Set sound file - File downloaded"
-        OpenFileDialog1.InitialDirectory = CStr(17)
+        OpenFileDialog1.InitialDirectory = CStr(Environment.SpecialFolder.MyComputer)
         Dim openfileresult As DialogResult = OpenFileDialog1.ShowDialog
         ' Cancel clears the stored clip and saves, so cancelling the dialog also removes the
         ' sound. Any other result leaves the setting unchanged.
@@ -684,7 +684,7 @@ Partial Public Class frmMain
         'Set the clip to play when a checksum file has been downloaded
         OpenFileDialog1.Filter = "Sound files (*.mp3;*wav)|*.mp3;*wav"
         OpenFileDialog1.Title = "Set sound file - Checksum downloaded"
-        OpenFileDialog1.InitialDirectory = CStr(17)
+        OpenFileDialog1.InitialDirectory = CStr(Environment.SpecialFolder.MyComputer)
         Dim openfileresult As DialogResult = OpenFileDialog1.ShowDialog
 
         ' Cancel clears and saves the clip, as in the other sound buttons.
@@ -703,7 +703,7 @@ Partial Public Class frmMain
         'Set the clip to play when an action is completed
         OpenFileDialog1.Filter = "Sound files (*.mp3;*wav)|*.mp3;*wav"
         OpenFileDialog1.Title = "Set sound file - Acton completed"
-        OpenFileDialog1.InitialDirectory = CStr(17)
+        OpenFileDialog1.InitialDirectory = CStr(Environment.SpecialFolder.MyComputer)
         Dim openfileresult As DialogResult = OpenFileDialog1.ShowDialog
 
         If openfileresult = DialogResult.Cancel Then
@@ -721,7 +721,7 @@ Partial Public Class frmMain
         'Set the clip to play when an error occurs
         OpenFileDialog1.Filter = "Sound files (*.mp3;*wav)|*.mp3;*wav"
         OpenFileDialog1.Title = "Set sound file - Error"
-        OpenFileDialog1.InitialDirectory = CStr(17)
+        OpenFileDialog1.InitialDirectory = CStr(Environment.SpecialFolder.MyComputer)
         Dim openfileresult As DialogResult = OpenFileDialog1.ShowDialog
 
         If openfileresult = DialogResult.Cancel Then
@@ -739,7 +739,7 @@ Partial Public Class frmMain
         'Set the clip to play when a movie has been downloaded
         OpenFileDialog1.Filter = "Sound files (*.mp3;*wav)|*.mp3;*wav"
         OpenFileDialog1.Title = "Set sound file - Chock and Awe"
-        OpenFileDialog1.InitialDirectory = CStr(17)
+        OpenFileDialog1.InitialDirectory = CStr(Environment.SpecialFolder.MyComputer)
         Dim openfileresult As DialogResult = OpenFileDialog1.ShowDialog
 
         If openfileresult = DialogResult.Cancel Then
@@ -757,7 +757,7 @@ Partial Public Class frmMain
         'Set the clip to play when says hello
         OpenFileDialog1.Filter = "Sound files (*.mp3;*wav)|*.mp3;*wav"
         OpenFileDialog1.Title = "Set sound file - Hello"
-        OpenFileDialog1.InitialDirectory = CStr(17)
+        OpenFileDialog1.InitialDirectory = CStr(Environment.SpecialFolder.MyComputer)
         Dim openfileresult As DialogResult = OpenFileDialog1.ShowDialog
 
         If openfileresult = DialogResult.Cancel Then
@@ -775,7 +775,7 @@ Partial Public Class frmMain
         'Set the clip to play when says goodbye
         OpenFileDialog1.Filter = "Sound files (*.mp3;*wav)|*.mp3;*wav"
         OpenFileDialog1.Title = "Set sound file - Goodbye"
-        OpenFileDialog1.InitialDirectory = CStr(17)
+        OpenFileDialog1.InitialDirectory = CStr(Environment.SpecialFolder.MyComputer)
         Dim openfileresult As DialogResult = OpenFileDialog1.ShowDialog
 
         If openfileresult = DialogResult.Cancel Then

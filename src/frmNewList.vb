@@ -506,7 +506,7 @@ Public Class frmNewList
         If evalString.Length = 2 Then
             evalString = evalString & "\"
         End If
-        Me.lvwDirectories.Items.Add(CStr(evalString & "                                         "), 0)
+        Me.lvwDirectories.Items.Add(evalString & "                                         ", 0)
 
     End Sub
 
@@ -581,7 +581,7 @@ Public Class frmNewList
         If evalString.Length = 2 Then
             evalString = evalString & "\"
         End If
-        Me.lvwDirectories.Items.Add(CStr(evalString & "                                         "), 1)
+        Me.lvwDirectories.Items.Add(evalString & "                                         ", 1)
 
     End Sub
 

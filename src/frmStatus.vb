@@ -1571,12 +1571,12 @@ Public Class frmStatus
             ' A VB array bound is its highest index, so this array holds lengthToCheck + 1 bytes.
             ' Smaller files use Length - 1 and hash exactly their own bytes. A zero-length file
             ' gives an empty array.
-            bytearrayinput = New Byte((lengthToCheck)) {}
+            bytearrayinput = New Byte(lengthToCheck) {}
         Else
-            bytearrayinput = New Byte((fs.Length - 1)) {}
+            bytearrayinput = New Byte(fs.Length - 1) {}
         End If
 
-        fs.Read(bytearrayinput, 0, (bytearrayinput.Length))
+        fs.Read(bytearrayinput, 0, bytearrayinput.Length)
         fs.Close()
 
         MD5hash = MD5.ComputeHash(bytearrayinput)
@@ -1660,7 +1660,7 @@ Public Class frmStatus
                     foundCopy = False
                     ' The larger download is kept. foundCopy is reset so the insert below records
                     ' its real path and time.
-                    outputMessage = "Same checksum but downloaded file is bigger : " & CStr(checkFileInfo.Name)
+                    outputMessage = "Same checksum but downloaded file is bigger : " & checkFileInfo.Name
                     myListViewItem = lvwUpdateLog.Items.Add(outputMessage)
                     myListViewItem.ForeColor = System.Drawing.Color.Red
                     If ScrollList Then
